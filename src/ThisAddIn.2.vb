@@ -1,0 +1,4 @@
+Imports Outlook = Microsoft.Office.Interop.Outlook
+
+Partial Public Class ThisAddIn
+End Class
