@@ -88,7 +88,7 @@ Public Class ContextMenu
     ''' Manifest names are compared ignoring case and must match the full resource name. Returns
     ''' Nothing when no resource matches.
     ''' </summary>
-    Private Shared Function GetResourceText(ByVal resourceName As String) As String
+    Friend Shared Function GetResourceText(ByVal resourceName As String) As String
         Dim asm As Assembly = Assembly.GetExecutingAssembly()
         Dim resourceNames() As String = asm.GetManifestResourceNames()
         For i = 0 To resourceNames.Length - 1

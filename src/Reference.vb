@@ -699,3 +699,80 @@ Public Class ElraVikEmailSvc
         MyBase.CancelAsync(userState)
     End Sub
 End Class
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "4.6.1055.0")>  _
+Public Delegate Sub MergeEmailCompletedEventHandler(ByVal sender As Object, ByVal e As MergeEmailCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "4.6.1055.0")>  _
+Public Delegate Sub ShowMergeTemplatesCompletedEventHandler(ByVal sender As Object, ByVal e As ShowMergeTemplatesCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "4.6.1055.0")>  _
+Public Delegate Sub ShowModulesCompletedEventHandler(ByVal sender As Object, ByVal e As ShowModulesCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "4.6.1055.0")>  _
+Public Delegate Sub ShowCountryCompletedEventHandler(ByVal sender As Object, ByVal e As ShowCountryCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "4.6.1055.0")>  _
+Public Delegate Sub ShowStatusCompletedEventHandler(ByVal sender As Object, ByVal e As ShowStatusCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "4.6.1055.0")>  _
+Public Delegate Sub RecordSearchCompletedEventHandler(ByVal sender As Object, ByVal e As RecordSearchCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "4.6.1055.0")>  _
+Public Delegate Sub RecordSearchV2CompletedEventHandler(ByVal sender As Object, ByVal e As RecordSearchV2CompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "4.6.1055.0")>  _
+Public Delegate Sub ShowCurrentRecordCompletedEventHandler(ByVal sender As Object, ByVal e As ShowCurrentRecordCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "4.6.1055.0")>  _
+Public Delegate Sub ShowDocumentCategoryCompletedEventHandler(ByVal sender As Object, ByVal e As ShowDocumentCategoryCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "4.6.1055.0")>  _
+Public Delegate Sub GetEmailRecipientsCompletedEventHandler(ByVal sender As Object, ByVal e As GetEmailRecipientsCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "4.6.1055.0")>  _
+Public Delegate Sub GetAttachedDocumentsCompletedEventHandler(ByVal sender As Object, ByVal e As GetAttachedDocumentsCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "4.6.1055.0")>  _
+Public Delegate Sub SaveDocumentCompletedEventHandler(ByVal sender As Object, ByVal e As SaveDocumentCompletedEventArgs)
+
+'''<remarks/>
+<System.CodeDom.Compiler.GeneratedCodeAttribute("wsdl", "4.6.1055.0")>  _
+Public Delegate Sub SaveDocumentByRecordIDCompletedEventHandler(ByVal sender As Object, ByVal e As SaveDocumentByRecordIDCompletedEventArgs)
+
+''' <summary>
+''' Client for the service that ThisAddIn.Login uses: a login, then the address that later calls
+''' go to.
+''' </summary>
+<System.Diagnostics.DebuggerStepThroughAttribute(),  _
+ System.ComponentModel.DesignerCategoryAttribute("code"),  _
+ System.Web.Services.WebServiceBindingAttribute(Name:="ServiceClientSoap", [Namespace]:="http://tempuri.org/")>  _
+Public Class ServiceClient
+    Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
+    
+    '''<remarks/>
+    <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/Login", RequestNamespace:="http://tempuri.org/", ResponseNamespace:="http://tempuri.org/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+    Public Sub Login(ByVal strUserName As String, ByVal strPassword As String)
+        Me.Invoke("Login", New Object() {strUserName, strPassword})
+    End Sub
+    
+    '''<remarks/>
+    <System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/GetSASQLServerURL", RequestNamespace:="http://tempuri.org/", ResponseNamespace:="http://tempuri.org/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)>  _
+    Public Function GetSASQLServerURL() As String
+        Dim results() As Object = Me.Invoke("GetSASQLServerURL", New Object(-1) {})
+        Return CType(results(0),String)
+    End Function
+End Class
+

@@ -47,6 +47,10 @@ Partial Public Class Ribbon
 
 #Region "Helper Functions"
 
+    Private Shared Function GetResourceText(ByVal resourceName As String) As String
+        Return ContextMenu.GetResourceText(resourceName)
+    End Function
+
     ' Start new thread and pass it appropriate method delegate
     Private Function StartNewThread(ByVal Method As System.Threading.ParameterizedThreadStart) As Thread
 
@@ -65,3 +69,14 @@ Partial Public Class Ribbon
 #End Region
 
 End Class
+
+Module ActiveThisRibbon
+
+    ''' <summary>
+    ''' Makes the ribbon UI the add-in's, as ContextMenu.Ribbon_Load does for its own.
+    ''' </summary>
+    Public Sub ActivateThisRibbon(ByVal ribbon As Microsoft.Office.Core.IRibbonUI)
+        Globals.ThisAddIn.SolutionRibbon = ribbon
+    End Sub
+
+End Module

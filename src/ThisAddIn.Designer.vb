@@ -1,8 +1,34 @@
 <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
  Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Tools.Office.ProgrammingModel.dll", "15.0.0.0")> _
+Partial Public Class ThisAddIn
+    Inherits Global.Microsoft.Office.Tools.Outlook.OutlookAddInBase
+
+    Private _factory As Global.Microsoft.Office.Tools.Outlook.Factory
+
+    Friend WithEvents Application As Global.Microsoft.Office.Interop.Outlook.Application
+
+    Public Sub New(ByVal factory As Global.Microsoft.Office.Tools.Outlook.Factory, ByVal serviceProvider As Global.System.IServiceProvider)
+        MyBase.New(factory, serviceProvider, "AddIn", "ThisAddIn")
+        Me._factory = factory
+    End Sub
+
+    Protected Overrides Sub Initialize()
+        MyBase.Initialize()
+        Globals.Factory = Me._factory
+        Me.Application = Me.GetHostItem(Of Global.Microsoft.Office.Interop.Outlook.Application)(GetType(Global.Microsoft.Office.Interop.Outlook.Application), "Application")
+        Globals.ThisAddIn = Me
+    End Sub
+End Class
+
+<Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+ Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Tools.Office.ProgrammingModel.dll", "15.0.0.0")> _
 Partial Friend NotInheritable Class Globals
 
+    Private Shared _ThisAddIn As ThisAddIn
+
     Private Shared _factory As Global.Microsoft.Office.Tools.Outlook.Factory
+
+    Private Shared _ThisRibbonCollection As ThisRibbonCollection
 
     Private Shared _ThisFormRegionCollection As ThisFormRegionCollection
 
@@ -82,5 +108,14 @@ Friend NotInheritable Class WindowFormRegionCollection
 
     Public Sub New(ByVal list As Global.System.Collections.Generic.IList(Of Global.Microsoft.Office.Tools.Outlook.IFormRegion))
         MyBase.New(list)
+    End Sub
+End Class
+
+<Global.System.Diagnostics.DebuggerNonUserCodeAttribute()> _
+Partial Friend NotInheritable Class ThisRibbonCollection
+    Inherits Global.Microsoft.Office.Tools.Ribbon.RibbonCollectionBase
+
+    Friend Sub New(ByVal factory As Global.Microsoft.Office.Tools.Ribbon.RibbonFactory)
+        MyBase.New(factory)
     End Sub
 End Class

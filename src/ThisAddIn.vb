@@ -1,5 +1,3 @@
-Imports System.Net
-
 Partial Public Class ThisAddIn
 
     ''' <summary>

@@ -10,8 +10,9 @@ Partial Public Class frmElraVikEmail
 
 #Region "Declarations"
 
-    'Settings Object
-    Private Property objSettings As Object
+    Private Delegate Sub StatusUpdateDelegate(ByVal StatusText As String)
+    Private Delegate Function GetCheckedItemsDelegate() As ListView.ListViewItemCollection
+
     'Email Selection
 
     Public WriteOnly Property SetApp() As Outlook.Application
@@ -627,6 +628,92 @@ Partial Public Class frmElraVikEmail
         ' this.
         IsUploading = False
 
+    End Sub
+#End Region
+
+
+
+#Region "Upload helpers"
+    ''' <summary>
+    ''' Saves the item as a .msg file in the temp folder and returns its bytes in base64, or "" when
+    ''' the item cannot be saved or read.
+    ''' </summary>
+    Public Function EmailToBase64(ByVal objItem As Object) As String
+        Dim strTempFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString & ".msg")
+
+        Try
+            objItem.SaveAs(strTempFile, Outlook.OlSaveAsType.olMSG)
+            Return Convert.ToBase64String(File.ReadAllBytes(strTempFile))
+        Catch ex As Exception
+            DebugGenerator("EmailToBase64", "Error: " & ex.Message, False)
+            Return ""
+        Finally
+            Try
+                File.Delete(strTempFile)
+            Catch
+            End Try
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The SMTP address of an Exchange address, resolved through a recipient of a new item.
+    ''' Returns the address unchanged when it cannot be resolved.
+    ''' </summary>
+    Public Function fnGetSMTPAddress(ByVal strExchangeAddress As String) As String
+        Try
+            Dim objMail As Outlook.MailItem = Globals.ThisAddIn.Application.CreateItem(Outlook.OlItemType.olMailItem)
+            Dim objRecipient As Outlook.Recipient = objMail.Recipients.Add(strExchangeAddress)
+            objRecipient.Resolve()
+            Return objRecipient.AddressEntry.GetExchangeUser().PrimarySmtpAddress
+        Catch ex As Exception
+            DebugGenerator("fnGetSMTPAddress", "Error: " & ex.Message, False)
+            Return strExchangeAddress
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The SMTP address of the sender: the Exchange user's primary address, otherwise the sender's
+    ''' own address. "" when Outlook gives neither.
+    ''' </summary>
+    Public Function fnGetSMTPAddress2(ByVal objMailItem As Outlook.MailItem) As String
+        Try
+            Dim objSender As Outlook.AddressEntry = objMailItem.Sender
+            If objSender IsNot Nothing AndAlso objSender.AddressEntryUserType = Outlook.OlAddressEntryUserType.olExchangeUserAddressEntry Then
+                Return objSender.GetExchangeUser().PrimarySmtpAddress
+            End If
+            Return objMailItem.SenderEmailAddress
+        Catch ex As Exception
+            DebugGenerator("fnGetSMTPAddress2", "Error: " & ex.Message, False)
+            Return ""
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Drops the characters a Windows file name cannot hold and shortens the name to intMaxLength,
+    ''' keeping its extension when fKeepExtension is set.
+    ''' </summary>
+    Public Function CleanFileName(ByVal strFileName As String, ByVal fKeepExtension As Boolean, ByVal intMaxLength As Integer) As String
+        Dim strClean As String = String.Concat(strFileName.Where(Function(c) AscW(c) >= 32 AndAlso Not "\/:*?""<>|".Contains(c))).Trim
+
+        If strClean.Length > intMaxLength Then
+            Dim strExtension As String = If(fKeepExtension, Path.GetExtension(strClean), "")
+            strClean = Microsoft.VisualBasic.Left(strClean, strClean.Length - strExtension.Length)
+            strClean = Microsoft.VisualBasic.Left(strClean, intMaxLength - strExtension.Length).Trim & strExtension
+        End If
+
+        Return strClean
+    End Function
+
+    ''' <summary>
+    ''' The description the user typed gives the document's description, and with ".msg" its file
+    ''' name; a typed ".msg" is not repeated.
+    ''' </summary>
+    Public Sub SplitDescription(ByVal strDescription As String, ByRef strFileDescription As String, ByRef strFileName As String)
+        strFileDescription = strDescription.Trim
+        If strFileDescription.ToLower.EndsWith(".msg") Then
+            strFileDescription = Microsoft.VisualBasic.Left(strFileDescription, strFileDescription.Length - 4).Trim
+        End If
+        strFileName = strFileDescription & ".msg"
     End Sub
 #End Region
 

@@ -808,4 +808,39 @@ Partial Public Class frmElraVikEmail
         End If
     End Sub
 
+    ''' <summary>
+    ''' Binds a "value,text" list, one item a line, to a combo or list box as a DataTable with Value
+    ''' and Text columns: a blank first row when fShowBlank is set, and only the texts that start
+    ''' with strPrefix when one is given.
+    ''' </summary>
+    Public Sub LoadData(ByVal strData As String, ByVal objList As ListControl, ByVal fShowBlank As Boolean, ByVal strPrefix As String)
+        Dim objTable As New DataTable
+        objTable.Columns.Add("Value", GetType(Integer))
+        objTable.Columns.Add("Text", GetType(String))
+
+        If fShowBlank Then objTable.Rows.Add(DBNull.Value, "")
+
+        For Each strLine As String In strData.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Dim intComma As Integer = strLine.IndexOf(",")
+            If intComma < 1 Then Continue For
+
+            Dim strText As String = strLine.Substring(intComma + 1).Trim
+            If strPrefix = "" OrElse strText.StartsWith(strPrefix, StringComparison.OrdinalIgnoreCase) Then
+                objTable.Rows.Add(CInt(strLine.Substring(0, intComma)), strText)
+            End If
+        Next
+
+        objList.DataSource = Nothing
+        objList.DisplayMember = "Text"
+        objList.ValueMember = "Value"
+        objList.DataSource = objTable
+    End Sub
+
+    ''' <summary>
+    ''' True when the system location names the client, ignoring case.
+    ''' </summary>
+    Public Function IsCustomClient(ByVal strURL As String, ByVal strClient As String) As Boolean
+        Return InStr(strURL, strClient, CompareMethod.Text) > 0
+    End Function
+
 End Class

@@ -7,10 +7,6 @@ Imports System.Xml
 Partial Public Class frmElraVikEmail
     Inherits System.Windows.Forms.Form
 
-    Private Property objSettings As Object
-
-
-
 #Region "Loading"
     Public Sub BindListsThread(ByVal URL As String, ByVal UserName As String, ByVal Password As String)
         Dim wsClient As ElraVikConnector
@@ -115,6 +111,37 @@ Partial Public Class frmElraVikEmail
         End Try
 
         DebugGenerator("BindListsThread", "Completed", False)
+    End Sub
+
+    Private Sub frmElraVikEmail_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        DebugGenerator("frmElraVikEmail_Load", "Started", True)
+
+        txtURL.Text = objSettings.SystemLocation
+        txtUserName.Text = objSettings.UserName
+        If objSettings.SavePassword Then txtPassword.Text = objSettings.Password
+        chkPassword.Checked = objSettings.SavePassword
+        txtCategorize.Text = objSettings.Category
+
+        Try
+            UploadRate = CLng(System.IO.File.ReadAllText(SavePath & "uploadrate.dat"))
+        Catch
+        End Try
+        Try
+            CurrentRecordList = System.IO.File.ReadAllText(SavePath & "CurrentRecordList.dat")
+        Catch
+        End Try
+
+        Listviewresults.ListViewItemSorter = ColumnSorter
+        MergePanel.Visible = EmailMerge
+        OutlookSelectionChanged()
+
+        fSetupDone = txtURL.Text <> "" And txtUserName.Text <> "" And txtPassword.Text <> ""
+        EnableDisable(False)
+        If fSetupDone Then BindLists()
+
+        Dim thUpdateCheck As New System.Threading.Thread(AddressOf UpdateCheckThread)
+        thUpdateCheck.IsBackground = True
+        thUpdateCheck.Start()
     End Sub
 
     Public Sub BindLists()
@@ -369,6 +396,87 @@ Partial Public Class frmElraVikEmail
 
         End If
 
+    End Sub
+
+    Private Sub cmdsearchrecords_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdsearchrecords.Click
+        Dim strCountryID As String = ""
+        Dim strActive As String = ""
+        Dim strResponse As String
+
+        DebugGenerator("cmdsearchrecords_Click", "Started", True)
+
+        For Each objCountry As DataRowView In lbxCountry.SelectedItems
+            If Not IsDBNull(objCountry("Value")) Then
+                If strCountryID <> "" Then strCountryID &= ","
+                strCountryID &= objCountry("Value").ToString
+            End If
+        Next
+        ' "1" active only, "0" inactive only, "" both.
+        If radActive.Checked Then
+            strActive = "1"
+        ElseIf radInactive.Checked Then
+            strActive = "0"
+        End If
+
+        Try
+            StatusUpdate("Searching ElraVik...")
+            Using objSVC As New ElraVikConnector(txtURL.Text, objSettings)
+                strResponse = objSVC.RecordSearchV2(txtUserName.Text, txtPassword.Text, txttrademark.Text, $"{cboModule.SelectedValue}", strCountryID,
+                                                    txtFileRef.Text, $"{cbostatus.SelectedValue}", txtowner.Text, txtotherparty.Text, txtapplicationno.Text,
+                                                    txtregistrationno.Text, txtintclass.Text, txtRecordReference.Text, txtClient.Text, txtAgent.Text, strActive)
+            End Using
+
+            Listviewresults.Items.Clear()
+            Listviewresults.Columns.Clear()
+            Listviewresults.SmallImageList = If(chkImages.Checked, imglistTMLogo, imglistBlank)
+            LoadData2(strResponse, Listviewresults, False)
+
+            ' DrawSubItem draws the logos that are in SavePath\pics\.
+            If chkImages.Checked Then
+                System.IO.Directory.CreateDirectory(SavePath & "pics\")
+                For Each objItem As ListViewItem In Listviewresults.Items
+                    Dim objTag As NodeData = objItem.Tag
+                    If objTag.TMLogo <> "" AndAlso Not System.IO.File.Exists(SavePath & "pics\" & objTag.TMLogo) Then
+                        Dim strLogo As String = GetTMLogo(objTag.RecordID, objTag.TableID)
+                        If strLogo <> "" Then System.IO.File.Copy(strLogo, SavePath & "pics\" & objTag.TMLogo)
+                    End If
+                Next
+            End If
+
+            MiddlePanel.SelectedIndex = 1
+            ApplyShading(Listviewresults)
+        Catch ex As Exception
+            StatusUpdate("Unable to search ElraVik. " & ex.Message)
+            DebugGenerator("cmdsearchrecords_Click", "Error: " & ex.Message, False)
+        End Try
+    End Sub
+
+    Private Sub cmdSendEmail_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSendEmail.Click
+        Dim fClientPublish As Boolean = chkClient.Checked
+        Dim fAgentPublish As Boolean = chkAgent.Checked
+        Dim strFileDescription As String = txtFileDescription.Text
+        Dim strCategorize As String = txtCategorize.Text
+        Dim strURL As String = txtURL.Text
+        Dim strUserName As String = txtUserName.Text
+        Dim strPassword As String = txtPassword.Text
+        Dim objSelection As New List(Of Object)(CurrentSelection)
+        Dim intCategoryID As Integer = 0
+        ' -1 when the category is not in the list; UploadEmailThread sends 0 then.
+        Dim intSentCategoryID As Integer = cboDocumentCategory.FindString("Email Sent")
+        Dim intReceivedCategoryID As Integer = cboDocumentCategory.FindString("Email Received")
+
+        If Not IsDBNull(cboDocumentCategory.SelectedValue) AndAlso cboDocumentCategory.SelectedValue IsNot Nothing Then
+            intCategoryID = cboDocumentCategory.SelectedValue
+        End If
+        If intSentCategoryID >= 0 Then intSentCategoryID = cboDocumentCategory.Items(intSentCategoryID)("Value")
+        If intReceivedCategoryID >= 0 Then intReceivedCategoryID = cboDocumentCategory.Items(intReceivedCategoryID)("Value")
+
+        cmdSendEmail.Text = "Sending to ElraVik..."
+        IsUploading = True
+
+        thUploadEmail = New System.Threading.Thread(Sub() UploadEmailThread(fClientPublish, fAgentPublish, strFileDescription, intCategoryID, strCategorize,
+                                                            intSentCategoryID, intReceivedCategoryID, objSelection, strURL, objSettings, strUserName, strPassword))
+        thUploadEmail.Start()
     End Sub
 
     Private Sub cmdSettings_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSettings.Click

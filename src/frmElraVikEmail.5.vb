@@ -99,6 +99,29 @@ Partial Public Class frmElraVikEmail
     End Sub
 
     ''' <summary>
+    ''' Reads the update page unless SavePath\updatecheck.cfg holds 0. A version newer than the one in
+    ''' AppTitle is handed to tmrUpdateStatus_Tick through objUpdateInfo and UpdateFound.
+    ''' </summary>
+    Private Sub UpdateCheckThread()
+        Try
+            If File.Exists(SavePath & "updatecheck.cfg") AndAlso File.ReadAllText(SavePath & "updatecheck.cfg").Trim = "0" Then Exit Sub
+
+            Dim objAutoUpdate As New AutoUpdate
+            If File.Exists(SavePath & "UpdateCheckURL.cfg") Then
+                objAutoUpdate.UpdateCheckURL = File.ReadAllText(SavePath & "UpdateCheckURL.cfg").Trim
+            End If
+
+            Dim objInfo As UpdateInfo = objAutoUpdate.Check(objSettings)
+            If objInfo IsNot Nothing AndAlso objInfo.VersionNo > Mid(AppTitle, InStrRev(AppTitle, "v") + 1) Then
+                objUpdateInfo = objInfo
+                UpdateFound = True
+            End If
+        Catch ex As Exception
+            DebugGenerator("UpdateCheckThread", "Error: " & ex.Message, False)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' ItemCheck fires before CheckedItems reflects the change, so PlusMinus adds the pending
     ''' change. Example: one item checked and being unchecked gives 1 - 1 = 0, which disables both
     ''' buttons. The buttons are left alone while the caption shows an upload is running.
@@ -328,7 +351,7 @@ Partial Public Class frmElraVikEmail
 
         Using wts As New ElraVikConnector(objSettings.SystemLocation, objSettings)
             ' The "http" prefix also matches https.
-            If Left(objSettings.SystemLocation, 4) = "http" Then
+            If Microsoft.VisualBasic.Left(objSettings.SystemLocation, 4) = "http" Then
                 Try
                     Dim strUploadedFileName As String = ""
                     Dim AttachedDocs As AttachedDocument() = wts.GetAttachedDocuments(objSettings.UserName, objSettings.Password, RecordID, TableID)
