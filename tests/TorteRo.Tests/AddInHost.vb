@@ -1,0 +1,112 @@
+Imports System.Threading
+Imports Outlook = Microsoft.Office.Interop.Outlook
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The add-in, started once for the whole run as the host starts it (Globals takes one add-in a
+''' process), and the helpers the tests share: a SavePath of a test's own, mails, forms' controls,
+''' waiting with the message loop running, and closing the dialogs a job ends in.
+''' </summary>
+Public Module AddInHost
+
+    Public ReadOnly objApplication As New Outlook.Application
+    Public ReadOnly objAddIn As TorteRo.ThisAddIn
+    ''' <summary>What Startup set, before any test changed it.</summary>
+    Public ReadOnly strStartupSavePath As String
+    Public ReadOnly objStartupSettings As TorteRo.Settings
+    Public ReadOnly strStartupConfigFolder As String = NewFolder()
+
+    Sub New()
+        ' Startup's SavePath is the application-data folder + ElraVik; Mono takes that folder from
+        ' XDG_CONFIG_HOME. A settings.xml is put there first, for Startup to load.
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", strStartupConfigFolder)
+        Directory.CreateDirectory(Path.Combine(strStartupConfigFolder, "ElraVik"))
+        Dim objSaved As New TorteRo.Settings With {.SystemLocation = "http://127.0.0.1:1/", .UserName = "startup", .Category = "Filed"}
+        objSaved.SaveToFile(Path.Combine(strStartupConfigFolder, "ElraVik", "settings.xml"))
+
+        objAddIn = New TorteRo.ThisAddIn(New Microsoft.Office.Tools.Outlook.Factory(), objApplication)
+        objAddIn.StartAddIn()
+        strStartupSavePath = objAddIn.SavePath
+        objStartupSettings = objAddIn.objSettings
+    End Sub
+
+    Public Function NewFolder() As String
+        Dim strFolder As String = Path.Combine(Path.GetTempPath(), "TorteRoTests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strFolder)
+        Return strFolder
+    End Function
+
+    ''' <summary>A SavePath and settings of the test's own, as Startup would have left them.</summary>
+    Public Function NewSavePath(Optional objSettings As TorteRo.Settings = Nothing) As String
+        objAddIn.SavePath = NewFolder() & Path.DirectorySeparatorChar
+        objAddIn.objSettings = If(objSettings, New TorteRo.Settings)
+        Return objAddIn.SavePath
+    End Function
+
+    Public Function NewMail(strFolder As String, strSubject As String, Optional strSender As String = "ann@example.com") As Outlook.MailItem
+        Dim objMail As Outlook.MailItem = objApplication.CreateItem(Outlook.OlItemType.olMailItem)
+        objMail.Subject = strSubject
+        objMail.Body = "Body of " & strSubject
+        objMail.Sender = New Outlook.AddressEntry(strSender, strSender)
+        objMail.To = "bob@example.com"
+        objMail.ReceivedTime = #12/1/2026 10:00:00 AM#
+        Return objApplication.AddFolder(strFolder).AddItem(objMail)
+    End Function
+
+    Public Function Find(Of T As Control)(objForm As Form, strName As String) As T
+        Return CType(objForm.Controls.Find(strName, True).Single(), T)
+    End Function
+
+    ''' <summary>Runs the message loop (timers, Invoke) until the condition holds; fails after intSeconds.</summary>
+    Public Sub WaitUntil(fnCondition As Func(Of Boolean), Optional intSeconds As Integer = 30)
+        Dim dtmEnd As Date = Now.AddSeconds(intSeconds)
+        Do Until fnCondition()
+            If Now > dtmEnd Then Throw New TimeoutException("The condition was not met in time")
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+    End Sub
+
+    Public Function OpenForm(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().LastOrDefault()
+    End Function
+
+    ''' <summary>
+    ''' Watches for a form of that type name (MessageBoxForm for MsgBox and MessageBox) and runs the
+    ''' action on it on its own thread; the returned list gets the text it showed. Meant for dialogs
+    ''' that block the test's thread or a worker.
+    ''' </summary>
+    Public Function OnDialog(strTypeName As String, Optional fnAction As Action(Of Form) = Nothing) As List(Of String)
+        Dim lstTexts As New List(Of String)
+        Dim objWatcher As New Thread(
+            Sub()
+                Dim dtmEnd As Date = Now.AddSeconds(60)
+                Do While Now < dtmEnd
+                    Dim objDialog As Form = Nothing
+                    Try
+                        objDialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = strTypeName AndAlso f.Visible)
+                    Catch
+                    End Try
+                    If objDialog IsNot Nothing Then
+                        objDialog.Invoke(Sub()
+                                             lstTexts.Add(DialogText(objDialog))
+                                             If fnAction IsNot Nothing Then fnAction(objDialog) Else objDialog.Close()
+                                         End Sub)
+                        Exit Do
+                    End If
+                    Thread.Sleep(50)
+                Loop
+            End Sub)
+        objWatcher.IsBackground = True
+        objWatcher.Start()
+        Return lstTexts
+    End Function
+
+    ''' <summary>A message box's message (Mono keeps it in a field of its MessageBoxForm), else the form's caption.</summary>
+    Public Function DialogText(objDialog As Form) As String
+        Dim objField = objDialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return If(objField IsNot Nothing, CStr(objField.GetValue(objDialog)), objDialog.Text)
+    End Function
+
+End Module
