@@ -74,10 +74,10 @@ Public Module AddInHost
 
     ''' <summary>
     ''' Watches for a form of that type name (MessageBoxForm for MsgBox and MessageBox) and runs the
-    ''' action on it on its own thread; the returned list gets the text it showed. Meant for dialogs
-    ''' that block the test's thread or a worker.
+    ''' action on it on its own thread once fnReady holds; the returned list gets the text it showed.
+    ''' Meant for dialogs that block the test's thread or a worker.
     ''' </summary>
-    Public Function OnDialog(strTypeName As String, Optional fnAction As Action(Of Form) = Nothing) As List(Of String)
+    Public Function OnDialog(strTypeName As String, Optional fnAction As Action(Of Form) = Nothing, Optional fnReady As Func(Of Form, Boolean) = Nothing) As List(Of String)
         Dim lstTexts As New List(Of String)
         Dim objWatcher As New Thread(
             Sub()
@@ -88,7 +88,7 @@ Public Module AddInHost
                         objDialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = strTypeName AndAlso f.Visible)
                     Catch
                     End Try
-                    If objDialog IsNot Nothing Then
+                    If objDialog IsNot Nothing AndAlso (fnReady Is Nothing OrElse CBool(objDialog.Invoke(Function() fnReady(objDialog)))) Then
                         objDialog.Invoke(Sub()
                                              lstTexts.Add(DialogText(objDialog))
                                              If fnAction IsNot Nothing Then fnAction(objDialog) Else objDialog.Close()
@@ -107,6 +107,20 @@ Public Module AddInHost
     Public Function DialogText(objDialog As Form) As String
         Dim objField = objDialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Return If(objField IsNot Nothing, CStr(objField.GetValue(objDialog)), objDialog.Text)
+    End Function
+
+    ''' <summary>
+    ''' The server stand-in on a free 127.0.0.1 port, with a copy of its data of the test's own, and
+    ''' settings pointing at it as user jsmith.
+    ''' </summary>
+    Public Function StartServer(Optional strUserName As String = "jsmith", Optional strPassword As String = "elravik1") As ElraVikServer
+        Dim strDataFile As String = Path.Combine(NewFolder(), "elravik-data.xml")
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "elravik-data.xml"), strDataFile)
+        Dim objServer As New ElraVikServer(strDataFile, ElraVikServer.FreePort())
+        objServer.Start()
+        NewSavePath(New TorteRo.Settings With {.SystemLocation = objServer.Url, .UserName = strUserName, .Password = strPassword,
+                                               .SavePassword = True, .ProxyAuthType = TorteRo.ProxyAuthTypes.NoProxy})
+        Return objServer
     End Function
 
 End Module
