@@ -72,7 +72,7 @@ Namespace Microsoft.Office.Interop.Outlook
             End Set
         End Property
 
-        ''' <summary>To recipients' names joined by "; ". Setting it makes the To recipients those of the text, split at ";".</summary>
+        ''' <summary>The To recipients' names: the text last set while they are still those it names, else the names joined by "; ". Setting it makes the To recipients those of the text, split at ";" (one already there under the same name is kept, a new one is resolved).</summary>
         Public Property [To] As String
             Get
                 Return Recipients.NamesOfType(OlMailRecipientType.olTo)

@@ -11,6 +11,7 @@ Namespace Microsoft.Office.Interop.Outlook
 
         Private ReadOnly objMailItem As MailItem
         Private ReadOnly lstRecipients As New List(Of Recipient)
+        Private ReadOnly dicTexts As New Dictionary(Of OlMailRecipientType, String)
 
         Friend Sub New(objMail As MailItem)
             objMailItem = objMail
@@ -59,13 +60,21 @@ Namespace Microsoft.Office.Interop.Outlook
             Return lstRecipients.GetEnumerator()
         End Function
 
+        ''' <summary>The text To, CC or BCC was last set to while its recipients are still those it names, else their names joined by "; ".</summary>
         Friend Function NamesOfType(intType As OlMailRecipientType) As String
-            Return String.Join("; ", lstRecipients.Where(Function(r) r.Type = intType).Select(Function(r) r.Name))
+            Dim strNames As String = String.Join("; ", lstRecipients.Where(Function(r) r.Type = intType).Select(Function(r) r.Name))
+            Dim strText As String = Nothing
+            If dicTexts.TryGetValue(intType, strText) AndAlso String.Join("; ", SplitNames(strText)) = strNames Then Return strText
+            Return strNames
+        End Function
+
+        Private Shared Function SplitNames(strNames As String) As IEnumerable(Of String)
+            Return If(strNames, "").Split(";"c).Select(Function(p) p.Trim()).Where(Function(p) p <> "")
         End Function
 
         Friend Function AddressesOfType(intType As OlMailRecipientType) As String
             Return String.Join("; ", lstRecipients.Where(Function(r) r.Type = intType).Select(
-                Function(r) If(String.IsNullOrEmpty(r.Address) OrElse r.Address = r.Name, r.Name, r.Name & " <" & r.Address & ">")))
+                Function(r) If(String.IsNullOrEmpty(r.Address) OrElse r.Name.Contains("<") OrElse r.Address = r.Name, r.Name, r.Name & " <" & r.Address & ">")))
         End Function
 
         ''' <summary>
@@ -75,9 +84,8 @@ Namespace Microsoft.Office.Interop.Outlook
         Friend Sub SetNamesOfType(intType As OlMailRecipientType, strNames As String)
             Dim lstOld As List(Of Recipient) = lstRecipients.Where(Function(r) r.Type = intType).ToList()
             lstRecipients.RemoveAll(Function(r) r.Type = intType)
-            For Each strPart As String In If(strNames, "").Split(";"c)
-                Dim strName As String = strPart.Trim()
-                If strName = "" Then Continue For
+            dicTexts(intType) = If(strNames, "")
+            For Each strName As String In SplitNames(strNames)
                 Dim objRecipient As Recipient = lstOld.FirstOrDefault(Function(r) String.Equals(r.Name, strName, StringComparison.OrdinalIgnoreCase))
                 If objRecipient IsNot Nothing Then
                     lstOld.Remove(objRecipient)
@@ -93,14 +101,14 @@ Namespace Microsoft.Office.Interop.Outlook
 
     Public Class Recipient
         Private ReadOnly objRecipients As Recipients
-        Private strName As String
+        Private ReadOnly strName As String
 
         Friend Sub New(objParent As Recipients, strRecipientName As String)
             objRecipients = objParent
             strName = If(strRecipientName, "")
         End Sub
 
-        ''' <summary>The text it was added with, the entry's display name once resolved.</summary>
+        ''' <summary>The text it was added with, e.g. "Jane Doe" or "Ann &lt;ann@example.com&gt;".</summary>
         Public ReadOnly Property Name As String
             Get
                 Return strName
@@ -144,9 +152,7 @@ Namespace Microsoft.Office.Interop.Outlook
                 Dim strDisplay As String = If(strName.Contains("<"), strName.Substring(0, strName.IndexOf("<"c)).Trim().Trim(""""c), "")
                 AddressEntry = New AddressEntry(If(strDisplay = "", strAddress, strDisplay), strAddress)
             End If
-            If AddressEntry Is Nothing Then Return False
-            strName = AddressEntry.Name
-            Return True
+            Return AddressEntry IsNot Nothing
         End Function
 
         Private Shared Function ParseAddress(strText As String) As String

@@ -54,6 +54,31 @@ Public Module AddInHost
         Return objApplication.AddFolder(strFolder).AddItem(objMail)
     End Function
 
+    ''' <summary>A control of the ribbon XML, as the host hands one to a callback.</summary>
+    Public Class RibbonControl
+        Implements Microsoft.Office.Core.IRibbonControl
+        Public Sub New(strId As String)
+            Id = strId
+        End Sub
+        Public ReadOnly Property Id As String Implements Microsoft.Office.Core.IRibbonControl.Id
+        Public ReadOnly Property Context As Object Implements Microsoft.Office.Core.IRibbonControl.Context
+        Public ReadOnly Property Tag As String = "" Implements Microsoft.Office.Core.IRibbonControl.Tag
+    End Class
+
+    ''' <summary>frmElraVikEmail as its ribbon button opens it (any form a test left open is closed first).</summary>
+    Public Function OpenEmailForm(Optional strButtonId As String = "btnElraVikTab") As TorteRo.frmElraVikEmail
+        For Each objOpen In Application.OpenForms.OfType(Of TorteRo.frmElraVikEmail)().ToList()
+            objOpen.Close()
+        Next
+        Dim objMenu As TorteRo.ContextMenu = objAddIn.GetRibbonExtensibility()
+        objMenu.DoElraVikContextAction(New RibbonControl(strButtonId))
+        Return OpenForm(Of TorteRo.frmElraVikEmail)()
+    End Function
+
+    Public Function StatusText(objForm As Form) As String
+        Return Find(Of StatusStrip)(objForm, "ssStatus").Items("sslblStatus").Text
+    End Function
+
     Public Function Find(Of T As Control)(objForm As Form, strName As String) As T
         Return CType(objForm.Controls.Find(strName, True).Single(), T)
     End Function
