@@ -23,9 +23,10 @@ Public Class AttachedDocumentData
                 strTMSAsmxPath = Mid(strTMSAsmxPath, 1, Len(strTMSAsmxPath) - 1)
             End If
 
-            ' This is the text before the last backslash. A FileName with no backslash gives Mid a
-            ' length of -1, which throws and ends in False.
-            System.IO.Directory.CreateDirectory(Mid(FileName, 1, InStrRev(FileName, "\") - 1))
+            ' This is the text before the last backslash or slash (Path.GetFullPath gives slashes
+            ' under Mono). A FileName with neither gives Mid a length of -1, which throws and ends
+            ' in False.
+            System.IO.Directory.CreateDirectory(Mid(FileName, 1, InStrRev(FileName.Replace("/", "\"), "\") - 1))
 
             strPostdata = "UserName=" & System.Net.WebUtility.UrlEncode(objSettings.UserName) & "&Password=" & System.Net.WebUtility.UrlEncode(objSettings.Password)
 

@@ -733,7 +733,7 @@ Partial Public Class frmElraVikEmail
         ' Set Combo Value
         Try
             If (CType(cbo.DataSource, DataTable)).Select("Value = '" & DesiredValue & "'").Length > 0 Then
-                cbo.SelectedValue = ActiveModule
+                cbo.SelectedValue = DesiredValue
             Else
                 cbo.SelectedIndex = 0
             End If

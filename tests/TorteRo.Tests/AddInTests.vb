@@ -59,4 +59,23 @@ Public Class AddInTests
         Assert.Same(objRibbonUI, objAddIn.SolutionRibbon)
     End Sub
 
+    <Fact>
+    Public Sub SendEmailToElraVik_OpensTheFormOnTheSelectedMails_OrOnTheMailOpenInAnInspector()
+        NewSavePath()
+        Dim objFirst As Object = NewMail("Inbox", "First"), objSecond As Object = NewMail("Sent Items", "Second")
+        objApplication.ActiveExplorer.Activate()
+        objApplication.ActiveExplorer.SetSelection(objFirst, objSecond)
+        Dim frm As TorteRo.frmElraVikEmail = OpenEmailForm("btnElraVikContextMultiple")
+        Assert.False(frm.InInspector)
+        Assert.Equal({objFirst, objSecond}, frm.CurrentSelection)
+
+        Dim objOpen As Object = NewMail("Inbox", "Open")
+        objApplication.OpenInspector(objOpen)
+        frm = OpenEmailForm()
+        Assert.True(frm.InInspector)
+        Assert.Equal({objOpen}, frm.CurrentSelection)
+        frm.Close()
+        objApplication.ActiveInspector.Close()
+    End Sub
+
 End Class

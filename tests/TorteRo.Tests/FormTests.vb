@@ -75,6 +75,23 @@ Public Class FormTests
             Assert.Contains("cmdsearchrecords_Click", File.ReadAllText(objAddIn.SavePath & "debug.txt"))
 
             Find(Of Button)(frm, "cmdSettings").PerformClick()
+            txtURL.Text = "config:proxyserver"
+            Dim intShownIndex As Integer = -1
+            OnDialog("frmProxyCredentials", Sub(f)
+                                                 intShownIndex = Find(Of ComboBox)(f, "cboProxyAuthType").SelectedIndex
+                                                 Find(Of ComboBox)(f, "cboProxyAuthType").SelectedIndex = 1
+                                                 Find(Of TextBox)(f, "txtProxyServer").Text = "http://127.0.0.1:3128"
+                                                 Find(Of Button)(f, "btnProxyOK").PerformClick()
+                                             End Sub)
+            lstMessages = OnDialog("MessageBoxForm")
+            Find(Of Button)(frm, "cmdSave").PerformClick()
+            Assert.Equal(2, intShownIndex)
+            Assert.Equal("Proxy server settings saved", lstMessages.Single())
+            Dim objSaved As New TorteRo.Settings
+            objSaved.LoadFromFile(objAddIn.SavePath & "settings.xml")
+            Assert.Equal(TorteRo.ProxyAuthTypes.ManualProxy, CType(objSaved.ProxyAuthType, TorteRo.ProxyAuthTypes))
+            Assert.Equal("http://127.0.0.1:3128", objSaved.ProxyServer)
+
             txtURL.Text = "config:SearchBoth=on"
             OnDialog("MessageBoxForm")
             Find(Of Button)(frm, "cmdSave").PerformClick()
@@ -136,6 +153,88 @@ Public Class FormTests
             Dim lstRows = Find(Of ListView)(frm, "Listviewresults").Items.Cast(Of ListViewItem)
             Assert.Equal(Color.GreenYellow, lstRows.Single(Function(i) i.SubItems(1).Text = "ACME").BackColor)
             Assert.NotEqual(Color.GreenYellow, lstRows.Single(Function(i) i.SubItems(1).Text = "BLUEBIRD").BackColor)
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Merge_MakesAMailForTheCheckedRecordWithItsDataLogoAndIds_WithoutATemplateSaysSo()
+        Using objServer As ElraVikServer = StartServer()
+            Dim frm As TorteRo.frmElraVikEmail = ConnectedForm("btnElraVikTabMerge")
+            Assert.True(Find(Of Panel)(frm, "MergePanel").Visible)
+            Search(frm, 2, "acme")
+            Dim cboMergeTemplate As ComboBox = Find(Of ComboBox)(frm, "cboMergeTemplate")
+            Assert.All(cboMergeTemplate.Items.Cast(Of Object).Skip(1), Sub(t) Assert.StartsWith("Trademarks", cboMergeTemplate.GetItemText(t)))
+            Find(Of ListView)(frm, "Listviewresults").Items.Cast(Of ListViewItem).Single(Function(i) CType(i.Tag, TorteRo.NodeData).RecordID = 1001).Checked = True
+
+            Dim lstMessages As List(Of String) = OnDialog("MessageBoxForm")
+            Find(Of Button)(frm, "cmdMergeEmail").PerformClick()
+            Assert.Equal("You must select a template.", lstMessages.Single())
+
+            cboMergeTemplate.SelectedValue = 1
+            Find(Of Button)(frm, "cmdMergeEmail").PerformClick()
+            Dim objMail As Outlook.MailItem = objApplication.ActiveInspector.CurrentItem
+            Assert.Contains("ACME", objMail.HTMLBody)
+            Assert.Contains("<img src=""cid:", objMail.HTMLBody)
+            Assert.Contains("width=""400"" height=""200""", objMail.HTMLBody)
+            Assert.DoesNotContain("##INLINELOGO", objMail.HTMLBody)
+            Assert.Equal("acme.png", objMail.Attachments(1).FileName)
+            Assert.Equal(1001, CInt(objMail.PropertyAccessor.GetProperty(TorteRo.GlobalUtils.GetCustomMessageProperty("ElraVik.RecordID"))))
+            Assert.Equal(2, CInt(objMail.PropertyAccessor.GetProperty(TorteRo.GlobalUtils.GetCustomMessageProperty("ElraVik.TableID"))))
+            objApplication.ActiveInspector.Close()
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UpdateCheck_OffersANewerVersion_DontRemindSkipsIt_StopCheckingIsHonoured()
+        Using objServer As ElraVikServer = StartServer()
+            File.WriteAllText(objAddIn.SavePath & "UpdateCheckURL.cfg", objServer.Url & "update")
+            Dim strOffered As String = ""
+            Dim lstDialogs As List(Of String) = OnDialog("frmAutoUpdate", Sub(f)
+                                                                               strOffered = Find(Of TextBox)(f, "txtAutoUpdate").Text
+                                                                               Find(Of Button)(f, "btnAccept").PerformClick()
+                                                                           End Sub)
+            Dim frm As TorteRo.frmElraVikEmail = ConnectedForm()
+            WaitUntil(Function() File.Exists(objAddIn.SavePath & "skipversion.dat"))
+            Assert.Contains("Version 3.3 ", strOffered)
+            Assert.Equal("3.3", File.ReadAllText(objAddIn.SavePath & "skipversion.dat"))
+            frm.Close()
+
+            File.WriteAllText(objServer.DataFile, File.ReadAllText(objServer.DataFile).Replace("version=""3.3""", "version=""3.4"""))
+            OnDialog("frmAutoUpdate", Sub(f)
+                                          Find(Of CheckBox)(f, "chkAutoCheck").Checked = True
+                                          Find(Of Button)(f, "btnAccept").PerformClick()
+                                      End Sub)
+            frm = ConnectedForm()
+            WaitUntil(Function() File.Exists(objAddIn.SavePath & "updatecheck.cfg"))
+            Assert.Equal("0", File.ReadAllText(objAddIn.SavePath & "updatecheck.cfg"))
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FormRules_UploadProgressEstimate_FileSizeText_ComboFallback()
+        Using objServer As ElraVikServer = StartServer()
+            Dim frm As TorteRo.frmElraVikEmail = ConnectedForm()
+
+            frm.UploadRate = 100000
+            frm.UploadFileSize = 1000000
+            frm.UploadDuration = 0
+            frm.IsUploading = True
+            Dim strBefore As String = StatusText(frm)
+            WaitUntil(Function() StatusText(frm) <> strBefore)
+            Assert.Equal(strBefore & " 50%", StatusText(frm))
+            frm.IsUploading = False
+
+            Assert.Equal("0.488KB", frm.FormattedFileSize(500))
+            Assert.Equal("1.500MB", frm.FormattedFileSize(-1572864))
+
+            Dim cboModule As ComboBox = Find(Of ComboBox)(frm, "cboModule")
+            frm.SetComboValue(cboModule, 18)
+            Assert.Equal(18, CInt(cboModule.SelectedValue))
+            frm.SetComboValue(cboModule, 999)
+            Assert.Equal(0, cboModule.SelectedIndex)
             frm.Close()
         End Using
     End Sub
