@@ -133,7 +133,6 @@ Partial Public Class frmElraVikEmail
 
         Listviewresults.ListViewItemSorter = ColumnSorter
         MergePanel.Visible = EmailMerge
-        OutlookSelectionChanged()
 
         fSetupDone = txtURL.Text <> "" And txtUserName.Text <> "" And txtPassword.Text <> ""
         EnableDisable(False)
@@ -531,7 +530,7 @@ Partial Public Class frmElraVikEmail
             If Not System.IO.File.Exists(ImagePath & myTag.TMLogo) Then
                 e.DrawDefault = True
             Else
-                myImage = Drawing.Image.FromFile(ImagePath & myTag.TMLogo)
+                myImage = Drawing.Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(ImagePath & myTag.TMLogo)))
                 e.DrawDefault = False
                 e.DrawBackground()
                 e.Graphics.DrawImage(myImage, e.SubItem.Bounds.Location)

@@ -61,21 +61,25 @@ Public Class AddInTests
 
     <Fact>
     Public Sub SendEmailToElraVik_OpensTheFormOnTheSelectedMails_OrOnTheMailOpenInAnInspector()
-        NewSavePath()
-        Dim objFirst As Object = NewMail("Inbox", "First"), objSecond As Object = NewMail("Sent Items", "Second")
-        objApplication.ActiveExplorer.Activate()
-        objApplication.ActiveExplorer.SetSelection(objFirst, objSecond)
-        Dim frm As TorteRo.frmElraVikEmail = OpenEmailForm("btnElraVikContextMultiple")
-        Assert.False(frm.InInspector)
-        Assert.Equal({objFirst, objSecond}, frm.CurrentSelection)
+        Using objServer As ElraVikServer = StartServer()
+            Dim objFirst As Object = NewMail("Inbox", "First"), objSecond As Object = NewMail("Sent Items", "Second")
+            objApplication.ActiveExplorer.Activate()
+            objApplication.ActiveExplorer.SetSelection(objFirst, objSecond)
+            Dim frm As TorteRo.frmElraVikEmail = OpenEmailForm("btnElraVikContextMultiple")
+            Assert.False(frm.InInspector)
+            WaitUntil(Function() StatusText(frm) = "Connected")
+            Assert.Equal({objFirst, objSecond}, frm.CurrentSelection)
 
-        Dim objOpen As Object = NewMail("Inbox", "Open")
-        objApplication.OpenInspector(objOpen)
-        frm = OpenEmailForm()
-        Assert.True(frm.InInspector)
-        Assert.Equal({objOpen}, frm.CurrentSelection)
-        frm.Close()
-        objApplication.ActiveInspector.Close()
+            Dim objOpen As Object = NewMail("Inbox", "Open")
+            objApplication.OpenInspector(objOpen)
+            frm = OpenEmailForm()
+            Assert.True(frm.InInspector)
+            WaitUntil(Function() StatusText(frm) = "Connected")
+            Assert.Equal({objOpen}, frm.CurrentSelection)
+            Assert.Equal("Email Received", Find(Of ComboBox)(frm, "cboDocumentCategory").Text)
+            frm.Close()
+            objApplication.ActiveInspector.Close()
+        End Using
     End Sub
 
 End Class

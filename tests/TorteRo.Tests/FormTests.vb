@@ -110,7 +110,9 @@ Public Class FormTests
             Dim frm As TorteRo.frmElraVikEmail = ConnectedForm()
             Dim lvResults As ListView = Find(Of ListView)(frm, "Listviewresults")
 
+            Find(Of CheckBox)(frm, "chkImages").Checked = True
             Search(frm, 2, "acme")
+            Assert.True(File.Exists(objAddIn.SavePath & "pics/acme.png"))
             Assert.Equal({"", "Trademark", "Logo", "Country"}, lvResults.Columns.Cast(Of ColumnHeader).Take(4).Select(Function(c) c.Text))
             Assert.NotEmpty(lvResults.Items)
             Assert.All(lvResults.Items.Cast(Of ListViewItem), Sub(i) Assert.Contains("ACME", i.SubItems(1).Text))
