@@ -105,7 +105,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub SearchRecords_ListsTheModulesColumnsAndRows_NoHitsSaysSo()
+    Public Sub SearchRecords_ListsTheModulesColumnsAndRows_SeveralModulesInThePortfolioLayout_NoHitsSaysSo()
         Using objServer As ElraVikServer = StartServer()
             Dim frm As TorteRo.frmElraVikEmail = ConnectedForm()
             Dim lvResults As ListView = Find(Of ListView)(frm, "Listviewresults")
@@ -117,6 +117,11 @@ Public Class FormTests
             Assert.NotEmpty(lvResults.Items)
             Assert.All(lvResults.Items.Cast(Of ListViewItem), Sub(i) Assert.Contains("ACME", i.SubItems(1).Text))
             Assert.Equal(lvResults.Items.Count & " records found", StatusText(frm))
+
+            Search(frm, 7, "")
+            Assert.Equal({"", "Module", "Trademark / Matter"}, lvResults.Columns.Cast(Of ColumnHeader).Take(3).Select(Function(c) c.Text))
+            Assert.Contains(lvResults.Items.Cast(Of ListViewItem), Function(i) i.SubItems(1).Text = "Patents")
+            Assert.Contains(lvResults.Items.Cast(Of ListViewItem), Function(i) i.SubItems(1).Text = "Trademarks")
 
             Search(frm, 2, "no such mark")
             Assert.Empty(lvResults.Items)
