@@ -230,10 +230,6 @@ Namespace Microsoft.Office.Interop.Outlook
         Public Sub SetProperty(SchemaName As String, Value As Object)
             dicProperties(SchemaName) = Value
         End Sub
-
-        Public Sub DeleteProperty(SchemaName As String)
-            dicProperties.Remove(SchemaName)
-        End Sub
     End Class
 
     Public Class Attachments
@@ -315,10 +311,6 @@ Namespace Microsoft.Office.Interop.Outlook
         End Property
 
         Public ReadOnly Property PropertyAccessor As New PropertyAccessor
-
-        Public Sub SaveAsFile(Path As String)
-            File.WriteAllBytes(Path, Data)
-        End Sub
     End Class
 
 End Namespace

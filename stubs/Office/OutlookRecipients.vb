@@ -48,14 +48,6 @@ Namespace Microsoft.Office.Interop.Outlook
         End Sub
 
         ''' <summary>Resolves every recipient; True when all resolved.</summary>
-        Public Function ResolveAll() As Boolean
-            Dim fAll As Boolean = True
-            For Each objRecipient As Recipient In lstRecipients
-                If Not objRecipient.Resolve() Then fAll = False
-            Next
-            Return fAll
-        End Function
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return lstRecipients.GetEnumerator()
         End Function
@@ -127,12 +119,6 @@ Namespace Microsoft.Office.Interop.Outlook
         Public Property Type As Integer = OlMailRecipientType.olTo
 
         Public Property AddressEntry As AddressEntry
-
-        Public ReadOnly Property Resolved As Boolean
-            Get
-                Return AddressEntry IsNot Nothing
-            End Get
-        End Property
 
         Public ReadOnly Property PropertyAccessor As New PropertyAccessor
 
