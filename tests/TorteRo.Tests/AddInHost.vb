@@ -37,9 +37,13 @@ Public Module AddInHost
         Return strFolder
     End Function
 
-    ''' <summary>A SavePath and settings of the test's own, as Startup would have left them.</summary>
+    ''' <summary>
+    ''' A SavePath and settings of the test's own, as Startup would have left them; update checks are
+    ''' off (updatecheck.cfg), so that no form reads the default update page off this machine.
+    ''' </summary>
     Public Function NewSavePath(Optional objSettings As TorteRo.Settings = Nothing) As String
         objAddIn.SavePath = NewFolder() & Path.DirectorySeparatorChar
+        File.WriteAllText(objAddIn.SavePath & "updatecheck.cfg", "0")
         objAddIn.objSettings = If(objSettings, New TorteRo.Settings)
         Return objAddIn.SavePath
     End Function

@@ -196,6 +196,7 @@ Public Class FormTests
     <Fact>
     Public Sub UpdateCheck_OffersANewerVersion_DontRemindSkipsIt_StopCheckingIsHonoured()
         Using objServer As ElraVikServer = StartServer()
+            File.Delete(objAddIn.SavePath & "updatecheck.cfg")
             File.WriteAllText(objAddIn.SavePath & "UpdateCheckURL.cfg", objServer.Url & "update")
             Dim strOffered As String = ""
             Dim lstDialogs As List(Of String) = OnDialog("frmAutoUpdate", Sub(f)
