@@ -631,8 +631,6 @@ Partial Public Class frmElraVikEmail
     End Sub
 #End Region
 
-
-
 #Region "Upload helpers"
     ''' <summary>
     ''' Saves the item as a .msg file in the temp folder and returns its bytes in base64, or "" when
