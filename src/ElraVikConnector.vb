@@ -10,7 +10,7 @@ Public Class ElraVikConnector
     Public Sub New(ByVal strSystemLocation As String, ByVal objSettings As Settings)
         MyBase.New()
 
-        Dim strLocation As String = If(strSystemLocation, "")
+        Dim strLocation As String = strSystemLocation
         If Not strLocation.EndsWith("/") Then strLocation &= "/"
         Me.Url = strLocation & "WebSvc/ElraVikEmailSvc.asmx"
 

@@ -676,7 +676,7 @@ Partial Public Class frmElraVikEmail
     Public Function fnGetSMTPAddress2(ByVal objMailItem As Outlook.MailItem) As String
         Try
             Dim objSender As Outlook.AddressEntry = objMailItem.Sender
-            If objSender IsNot Nothing AndAlso objSender.AddressEntryUserType = Outlook.OlAddressEntryUserType.olExchangeUserAddressEntry Then
+            If objSender.AddressEntryUserType = Outlook.OlAddressEntryUserType.olExchangeUserAddressEntry Then
                 Return objSender.GetExchangeUser().PrimarySmtpAddress
             End If
             Return objMailItem.SenderEmailAddress
