@@ -104,26 +104,34 @@ Public Module AddInHost
     ''' <summary>
     ''' Watches for a form of that type name (MessageBoxForm for MsgBox and MessageBox) and runs the
     ''' action on it on its own thread once fnReady holds; the returned list gets the text it showed.
-    ''' Meant for dialogs that block the test's thread or a worker.
+    ''' Meant for dialogs that block the test's thread or a worker. Mono can run the action while the
+    ''' dialog is still being shown, before its buttons take a click, so it is run again each second
+    ''' until that dialog has closed.
     ''' </summary>
     Public Function OnDialog(strTypeName As String, Optional fnAction As Action(Of Form) = Nothing, Optional fnReady As Func(Of Form, Boolean) = Nothing) As List(Of String)
         Dim lstTexts As New List(Of String)
         Dim objWatcher As New Thread(
             Sub()
-                Dim dtmEnd As Date = Now.AddSeconds(60)
+                Dim objHandled As Form = Nothing
+                Dim dtmEnd As Date = Now.AddMinutes(5)
                 Do While Now < dtmEnd
-                    Dim objDialog As Form = Nothing
                     Try
-                        objDialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = strTypeName AndAlso f.Visible)
+                        Dim objDialog As Form = objHandled
+                        If objDialog Is Nothing Then
+                            objDialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = strTypeName AndAlso f.Visible)
+                        ElseIf objDialog.IsDisposed OrElse Not objDialog.Visible Then
+                            Exit Do
+                        End If
+                        If objDialog IsNot Nothing AndAlso (fnReady Is Nothing OrElse CBool(objDialog.Invoke(Function() fnReady(objDialog)))) Then
+                            objDialog.Invoke(Sub()
+                                                 If objHandled Is Nothing Then lstTexts.Add(DialogText(objDialog))
+                                                 objHandled = objDialog
+                                                 If fnAction IsNot Nothing Then fnAction(objDialog) Else objDialog.Close()
+                                             End Sub)
+                            Thread.Sleep(1000)
+                        End If
                     Catch
                     End Try
-                    If objDialog IsNot Nothing AndAlso (fnReady Is Nothing OrElse CBool(objDialog.Invoke(Function() fnReady(objDialog)))) Then
-                        objDialog.Invoke(Sub()
-                                             lstTexts.Add(DialogText(objDialog))
-                                             If fnAction IsNot Nothing Then fnAction(objDialog) Else objDialog.Close()
-                                         End Sub)
-                        Exit Do
-                    End If
                     Thread.Sleep(50)
                 Loop
             End Sub)

@@ -78,7 +78,7 @@ Public Class FormTests
             txtURL.Text = "config:proxyserver"
             Dim intShownIndex As Integer = -1
             OnDialog("frmProxyCredentials", Sub(f)
-                                                 intShownIndex = Find(Of ComboBox)(f, "cboProxyAuthType").SelectedIndex
+                                                 If intShownIndex = -1 Then intShownIndex = Find(Of ComboBox)(f, "cboProxyAuthType").SelectedIndex
                                                  Find(Of ComboBox)(f, "cboProxyAuthType").SelectedIndex = 1
                                                  Find(Of TextBox)(f, "txtProxyServer").Text = "http://127.0.0.1:3128"
                                                  Find(Of Button)(f, "btnProxyOK").PerformClick()

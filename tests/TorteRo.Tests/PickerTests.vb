@@ -9,6 +9,7 @@ Public Class PickerTests
         objApplication.OpenInspector(objMail)
         OnDialog("frmPicker",
                  Sub(f)
+                     lstListed.Clear()
                      For Each objItem As ListViewItem In Find(Of ListView)(f, "lvPicker").Items
                          lstListed.Add(objItem.Text)
                          objItem.Checked = (objItem.Text = strCheck)
