@@ -425,6 +425,7 @@ Partial Public Class frmElraVikEmail
                                                     txtregistrationno.Text, txtintclass.Text, txtRecordReference.Text, txtClient.Text, txtAgent.Text, strActive)
             End Using
 
+            MiddlePanel.SelectedIndex = 1
             Listviewresults.Items.Clear()
             Listviewresults.Columns.Clear()
             Listviewresults.SmallImageList = If(chkImages.Checked, imglistTMLogo, imglistBlank)
@@ -442,7 +443,6 @@ Partial Public Class frmElraVikEmail
                 Next
             End If
 
-            MiddlePanel.SelectedIndex = 1
             ApplyShading(Listviewresults)
         Catch ex As Exception
             StatusUpdate("Unable to search ElraVik. " & ex.Message)

@@ -97,6 +97,25 @@ Public Module AddInHost
         Loop
     End Sub
 
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (strDisplay As IntPtr) As IntPtr
+    Private Declare Function XFlush Lib "libX11.so.6" (ptrDisplay As IntPtr) As Integer
+    Private Declare Function XTestFakeMotionEvent Lib "libXtst.so.6" (ptrDisplay As IntPtr, intScreen As Integer, intX As Integer, intY As Integer, intDelay As UInteger) As Integer
+    Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (ptrDisplay As IntPtr, intButton As UInteger, fPressed As Boolean, intDelay As UInteger) As Integer
+    Private ReadOnly ptrDisplay As IntPtr = XOpenDisplay(IntPtr.Zero)
+
+    ''' <summary>
+    ''' A left click at that point of the control, given to the X server as a user's click is, so it
+    ''' reaches whatever window shows there.
+    ''' </summary>
+    Public Sub ClickAt(objControl As Control, ptPoint As Point)
+        Application.DoEvents()
+        Dim ptScreen As Point = objControl.PointToScreen(ptPoint)
+        XTestFakeMotionEvent(ptrDisplay, -1, ptScreen.X, ptScreen.Y, 0)
+        XTestFakeButtonEvent(ptrDisplay, 1, True, 0)
+        XTestFakeButtonEvent(ptrDisplay, 1, False, 0)
+        XFlush(ptrDisplay)
+    End Sub
+
     Public Function OpenForm(Of T As Form)() As T
         Return Application.OpenForms.OfType(Of T)().LastOrDefault()
     End Function

@@ -131,6 +131,28 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub SearchResults_AClickOnAColumnTitleSortsByIt_TheHeadersBoxChecksAndUnchecksAll()
+        Using objServer As ElraVikServer = StartServer()
+            Dim frm As TorteRo.frmElraVikEmail = ConnectedForm()
+            Dim lvResults As ListView = Find(Of ListView)(frm, "Listviewresults")
+            Search(frm, 2, "acme")
+            Dim lstCountries = Function() lvResults.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(3).Text).ToArray()
+            Assert.Equal({"Australia", "United Kingdom", "New Zealand"}, lstCountries())
+
+            ClickAt(lvResults, New Point(lvResults.Columns.Cast(Of ColumnHeader).Take(3).Sum(Function(c) c.Width) + 10, 5))
+            WaitUntil(Function() lstCountries()(1) = "New Zealand")
+            Assert.Equal({"Australia", "New Zealand", "United Kingdom"}, lstCountries())
+
+            ClickAt(lvResults, New Point(8, 8))
+            WaitUntil(Function() lvResults.CheckedItems.Count = 3)
+            Assert.True(Find(Of Button)(frm, "cmdSendEmail").Enabled)
+            ClickAt(lvResults, New Point(8, 8))
+            WaitUntil(Function() lvResults.CheckedItems.Count = 0)
+            frm.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SendEmail_UploadsEachSelectedMailToTheCheckedRecord_ThenTheReopenedFormListsItAsACurrentRecord()
         Using objServer As ElraVikServer = StartServer()
             objApplication.ActiveExplorer.Activate()
