@@ -57,9 +57,9 @@ Public Class AttachedDocumentData
             End Select
 
             ' The form body has to be written and the stream closed before GetResponse is called.
-            Dim postStream = request.GetRequestStream()
-            postStream.Write(System.Text.UTF8Encoding.UTF8.GetBytes(strPostdata), 0, strPostdata.Length)
-            postStream.Close()
+            Using postStream = request.GetRequestStream()
+                postStream.Write(System.Text.UTF8Encoding.UTF8.GetBytes(strPostdata), 0, strPostdata.Length)
+            End Using
 
             Using response As System.Net.HttpWebResponse = CType(request.GetResponse(), System.Net.HttpWebResponse)
                 ' The file is created only after a response arrives, so an error status leaves no

@@ -447,6 +447,10 @@ Partial Public Class frmElraVikEmail
 
                                         End Try
 
+                                    Else
+                                        ' Only a mail item gives the details an upload needs, so any other
+                                        ' item is not sent and is counted as a failure below.
+                                        strBase64 = ""
                                     End If
 
                                     ' An e-mail is uploaded only if its Base64 text is non-empty.
@@ -556,10 +560,11 @@ Partial Public Class frmElraVikEmail
                                                 Try
                                                     ' Selection holds plain Objects, so categories and
                                                     ' save are late-bound calls resolved at run time.
-                                                    If IsDBNull(Selection.Item(i).categories) Then
+                                                    If IsDBNull(Selection.Item(i).categories) OrElse Selection.Item(i).categories = "" Then
                                                         Selection.Item(i).categories = Selection.Item(i).categories & Categorize
+                                                    Else
+                                                        Selection.Item(i).categories = Selection.Item(i).categories & "," & Categorize
                                                     End If
-                                                    Selection.Item(i).categories = Selection.Item(i).categories & "," & Categorize
                                                 Catch ex As Exception
                                                     failupload.AppendLine(ex.ToString & "Set category failed for e-mail (" & CStr(i + 1) & ")")
                                                 End Try
@@ -605,11 +610,13 @@ Partial Public Class frmElraVikEmail
 
                     Catch ex As Exception
 
-                        ' Errors caught here are only logged. The user sees no dialog for them.
+                        ' The error ends the run; it is shown with the failures collected so far.
                         UploadFileSize = 0
                         IsUploading = False
 
                         DebugGenerator("Error covering whole procedure", ex.Message.ToString, True)
+                        failupload.AppendLine("Sending stopped: " & ex.Message)
+                        MessageBox.Show("There were errors sending some or all e-mails to ElraVik. Please see below:" & ControlChars.NewLine & ControlChars.NewLine & failupload.ToString(), "Send to ElraVik Complete", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
                     End Try
 

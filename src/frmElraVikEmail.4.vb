@@ -94,7 +94,7 @@ Partial Public Class frmElraVikEmail
                     End If
                 Catch ex As Exception
                     ListsBound = -1
-                    If EmailMerge And MergeTemplateData = "" Then
+                    If EmailMerge And MergeTemplateData = "" And Not fWebServiceError Then
                         StatusUpdate("Outlook e-mail marging is not available on this ElraVik server. Please login to ElraVik to use e-mail merging from your browser.")
                     Else
                         StatusUpdate("Unable to connect to ElraVik. Please check your settings.")
@@ -145,10 +145,12 @@ Partial Public Class frmElraVikEmail
 
     Public Sub BindLists()
         Dim myThread As System.Threading.Thread
+        ' The settings are read here, on the UI thread, before the new thread starts.
+        Dim strURL As String = txtURL.Text, strUserName As String = txtUserName.Text, strPassword As String = txtPassword.Text
         ' Binding runs on a new thread and this call returns at once; results arrive through the
         ' public data fields and ListsBound.
         myThread = New System.Threading.Thread(New System.Threading.ThreadStart(Sub()
-                                                                                    BindListsThread(txtURL.Text, txtUserName.Text, txtPassword.Text)
+                                                                                    BindListsThread(strURL, strUserName, strPassword)
                                                                                 End Sub))
         myThread.Start()
     End Sub
@@ -208,7 +210,8 @@ Partial Public Class frmElraVikEmail
                         System.IO.File.WriteAllText(SavePath & FilenameIn & ".cfg", FileContents)
                         MsgBox(FilenameIn & " is " & FileContents, vbInformation, AppTitle)
                     End If
-                Catch
+                Catch ex As Exception
+                    MsgBox("The setting could not be saved. " & ex.Message, vbCritical, AppTitle)
                 End Try
             End If
 
@@ -535,11 +538,14 @@ Partial Public Class frmElraVikEmail
                 e.DrawBackground()
                 e.Graphics.DrawImage(myImage, e.SubItem.Bounds.Location)
                 ' Text starts right after the image, offset by the image width.
+                Dim objBrush As New SolidBrush(e.SubItem.ForeColor)
                 e.Graphics.DrawString(e.SubItem.Text, _
                                       e.SubItem.Font, _
-                                      New SolidBrush(e.SubItem.ForeColor), _
+                                      objBrush, _
                                      e.SubItem.Bounds.Location.X + myImage.Width, _
                                       e.SubItem.Bounds.Location.Y)
+                objBrush.Dispose()
+                myImage.Dispose()
             End If
         Else
             e.DrawDefault = True

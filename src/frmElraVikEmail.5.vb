@@ -411,7 +411,7 @@ Partial Public Class frmElraVikEmail
             Dim img As New System.Drawing.Bitmap(FileName)
             Dim ratio As Double = 0.0F
 
-            If img.Width > MaxSize Then
+            If img.Width > img.Height Then
                 ratio = MaxSize / img.Width
             Else
                 ratio = MaxSize / img.Height
@@ -419,6 +419,7 @@ Partial Public Class frmElraVikEmail
 
             Dim width As Integer = Int(img.Width * ratio)
             Dim height As Integer = Int(img.Height * ratio)
+            img.Dispose()
 
             strWidth = "width=""" & width.ToString() & """ height=""" & height.ToString() & """"
 

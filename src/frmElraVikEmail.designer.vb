@@ -604,7 +604,7 @@ Partial Class frmElraVikEmail
         Me.lblinclass.AutoSize = True
         Me.lblinclass.Location = New System.Drawing.Point(779, 10)
         Me.lblinclass.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
-        Me.lblinclass.Name = "lblinclass"
+        Me.lblinclass.Name = "lblintclass"
         Me.lblinclass.Size = New System.Drawing.Size(65, 17)
         Me.lblinclass.TabIndex = 122
         Me.lblinclass.Text = "Int. Class"

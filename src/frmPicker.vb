@@ -75,11 +75,17 @@ Public Class frmPicker
             ' A cached copy is reused while its creation time plus one day is not before today's
             ' midnight. A file created yesterday at 15:00 gives today 15:00 and is reused, while
             ' one created two days ago at 23:00 gives yesterday 23:00 and is downloaded again.
-            If IO.File.Exists(DocumentPath) AndAlso DateAdd(DateInterval.Day, 1, IO.File.GetCreationTime(DocumentPath)) >= Now.Date Then
-            Else
-                objAttachedDocumentData.Download(DocumentPath, objAttachedDocument.URI)
-            End If
-            If IO.File.Exists(DocumentPath) Then CurrentMessage.Attachments.Add(DocumentPath, , , )
+            Try
+                If IO.File.Exists(DocumentPath) AndAlso DateAdd(DateInterval.Day, 1, IO.File.GetCreationTime(DocumentPath)) >= Now.Date Then
+                Else
+                    objAttachedDocumentData.Download(DocumentPath, objAttachedDocument.URI)
+                End If
+                If IO.File.Exists(DocumentPath) Then CurrentMessage.Attachments.Add(DocumentPath, , , )
+            Catch ex As Exception
+                ' An error left on this worker thread would end the host and leave the dialog open,
+                ' so it is logged and the next document is taken.
+                DebugGenerator("DownloadAttachedDocumentsThread", "Error: " & ex.Message, False)
+            End Try
             DownloadProgress = ""
         Next
         Downloading = False

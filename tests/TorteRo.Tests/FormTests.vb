@@ -2,6 +2,13 @@ Imports Outlook = Microsoft.Office.Interop.Outlook
 
 Public Class FormTests
 
+    ''' <summary>An Outlook item that is not a mail, such as a meeting request: it saves itself as a .msg as any item does.</summary>
+    Public Class MeetingRequest
+        Public Sub SaveAs(strPath As String, objType As Object)
+            File.WriteAllText(strPath, "BEGIN:VCALENDAR")
+        End Sub
+    End Class
+
     Private Shared Function Yes() As Action(Of Form)
         Return Sub(f) f.DialogResult = DialogResult.Yes
     End Function
@@ -126,6 +133,15 @@ Public Class FormTests
             Search(frm, 2, "no such mark")
             Assert.Empty(lvResults.Items)
             Assert.Equal("No matching records found", StatusText(frm))
+
+            ' A record without client, agent and record reference shows them empty, not the previous record's.
+            Dim lvRows As New ListView
+            frm.LoadData2("<doc><record><tableid value=""2""/><recordid value=""1""/><recordownerid value=""501""/><trademark value=""ONE""/>" &
+                          "<recordreference value=""R1""/><client value=""Client One""/><agent value=""Agent One""/><intclasses value=""9""/></record>" &
+                          "<record><tableid value=""18""/><recordid value=""2""/><recordownerid value=""502""/><trademark value=""TWO""/><intclasses value=""""/></record></doc>", lvRows, False)
+            Dim objTwo As ListViewItem = lvRows.Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(2).Text = "TWO")
+            Assert.Equal({"Client", "Agent", "Record Ref."}, {lvRows.Columns(7).Text, lvRows.Columns(8).Text, lvRows.Columns(10).Text})
+            Assert.Equal({"", "", ""}, {objTwo.SubItems(7).Text, objTwo.SubItems(8).Text, objTwo.SubItems(10).Text})
             frm.Close()
         End Using
     End Sub
@@ -175,6 +191,15 @@ Public Class FormTests
             Assert.Equal("The selected e-mails have been sent to ElraVik", lstMessages(0))
             Dim lstUploads As String() = Directory.GetFiles(Path.Combine(objServer.UploadFolder, "1002"), "*.msg", SearchOption.AllDirectories)
             Assert.Equal({"Renewal instructions.msg", "Renewal notice.msg"}, lstUploads.Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+
+            ' An item that is not a mail is not sent, and not under the details of the mail before it.
+            WaitUntil(Function() Find(Of Button)(frm, "cmdSendEmail").Text = "Send Email to ElraVik")
+            objApplication.ActiveExplorer.SetSelection(NewMail("Inbox", "Hearing date"), New MeetingRequest)
+            lstMessages = OnDialog("MessageBoxForm")
+            Find(Of Button)(frm, "cmdSendEmail").PerformClick()
+            WaitUntil(Function() lstMessages.Count > 0)
+            Assert.Contains("e-mail (2)", lstMessages(0))
+            Assert.Single(Directory.GetFiles(Path.Combine(objServer.UploadFolder, "1002"), "Hearing date.msg", SearchOption.AllDirectories))
             frm.Close()
 
             frm = ConnectedForm()
@@ -205,7 +230,7 @@ Public Class FormTests
             Dim objMail As Outlook.MailItem = objApplication.ActiveInspector.CurrentItem
             Assert.Contains("ACME", objMail.HTMLBody)
             Assert.Contains("<img src=""cid:", objMail.HTMLBody)
-            Assert.Contains("width=""400"" height=""200""", objMail.HTMLBody)
+            Assert.Contains("width=""200"" height=""100""", objMail.HTMLBody)
             Assert.DoesNotContain("##INLINELOGO", objMail.HTMLBody)
             Assert.Equal("acme.png", objMail.Attachments(1).FileName)
             Assert.Equal(1001, CInt(objMail.PropertyAccessor.GetProperty(TorteRo.GlobalUtils.GetCustomMessageProperty("ElraVik.RecordID"))))
