@@ -15,12 +15,12 @@ Public Class AttachedDocumentData
 
         Try
             Dim strPostdata As String
-            Dim strTMSAsmxPath As String = objSettings.SystemLocation
+            Dim strSystemLocation As String = objSettings.SystemLocation
 
             ' One trailing slash is dropped so that appending a URI that starts with "/" does not
             ' double it.
-            If Right(strTMSAsmxPath, 1) = "/" Then
-                strTMSAsmxPath = Mid(strTMSAsmxPath, 1, Len(strTMSAsmxPath) - 1)
+            If Right(strSystemLocation, 1) = "/" Then
+                strSystemLocation = Mid(strSystemLocation, 1, Len(strSystemLocation) - 1)
             End If
 
             ' This is the text before the last backslash or slash (Path.GetFullPath gives slashes
@@ -32,7 +32,7 @@ Public Class AttachedDocumentData
 
             Dim json = ""
 
-            Dim request As System.Net.HttpWebRequest = CType(System.Net.WebRequest.Create(strTMSAsmxPath & URI), System.Net.HttpWebRequest)
+            Dim request As System.Net.HttpWebRequest = CType(System.Net.WebRequest.Create(strSystemLocation & URI), System.Net.HttpWebRequest)
             request.Method = "POST"
             request.ContentType = "application/x-www-form-urlencoded"
             request.ContentLength = strPostdata.Length

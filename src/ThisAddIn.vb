@@ -25,7 +25,7 @@ Partial Public Class ThisAddIn
     ''' This is a Structure, so ActiveReference hands out a copy, and edits to that copy never reach
     ''' this field.
     ''' </summary>
-    Private _activeReferences As ServiceReference
+    Private _activeReference As ServiceReference
     Private _activeProxy As ServiceClient
 
 #End Region
@@ -41,7 +41,7 @@ Partial Public Class ThisAddIn
 
         ' Ensure that we will always need to log on in order to relogin when using a new service reference
         If _state = LoginState.NO_SERVICE_REFERENCE_DEFINED Then
-            NRefreshState()
+            RefreshState()
         End If
 
         Call SetActiveServiceReference()
@@ -64,11 +64,11 @@ Partial Public Class ThisAddIn
 
     Public ReadOnly Property ActiveReference() As ServiceReference
         Get
-            ActiveReference = _activeReferences
+            ActiveReference = _activeReference
         End Get
     End Property
 
-    Private Sub NRefreshState()
+    Private Sub RefreshState()
         _state = LoginState.NOT_LOGGED_IN
     End Sub
 
@@ -82,14 +82,14 @@ Partial Public Class ThisAddIn
 
         ' VB treats a String as equal to Nothing when it is Nothing or empty, so both count as
         ' undefined.
-        If _activeReferences.name = Nothing Then
+        If _activeReference.name = Nothing Then
             _state = LoginState.NO_SERVICE_REFERENCE_DEFINED
             Return
         End If
 
         ' Both the name and the URL must equal the configured values, and a mismatch in either
         ' blocks login.
-        With _activeReferences
+        With _activeReference
 
             ' Ensure that the activereference exists else generate an error
             If (Not .name = Configuration.ConfigurationManager.AppSettings("SPECIFIC_CLIENT_NAME_KEY")) Or (Not .dynamicUrl = Configuration.ConfigurationManager.AppSettings("DYNAMIC_CONNECTION_URL_KEY")) Then
@@ -108,7 +108,7 @@ Partial Public Class ThisAddIn
 
         _activeProxy = New ServiceClient
 
-        With _activeReferences
+        With _activeReference
 
             ' This callback is process-wide and replaces any earlier one, so it governs every
             ' HTTPS connection in the host process, not only this proxy.

@@ -25,7 +25,7 @@ Partial Public Class frmElraVikEmail
     Friend WithEvents MiddlePanel As System.Windows.Forms.TabControl
     Friend WithEvents tab1recordsearch As System.Windows.Forms.TabPage
     Friend WithEvents cmdsearchrecords As System.Windows.Forms.Button
-    Friend WithEvents lblinclass As System.Windows.Forms.Label
+    Friend WithEvents lblintclass As System.Windows.Forms.Label
     Friend WithEvents txtintclass As System.Windows.Forms.TextBox
     Friend WithEvents lblregistrationno As System.Windows.Forms.Label
     Friend WithEvents txtregistrationno As System.Windows.Forms.TextBox

@@ -17,11 +17,11 @@ Partial Public Class frmElraVikEmail
     ''' before any column is added.
     ''' </summary>
     Public Sub LoadData2(ByVal strData As String,
-    ByRef cboid As ListView,
+    ByRef lvResults As ListView,
     ByVal fShowBlank As Boolean)
         Dim RecordID As String = "", Trademark As String = "", RecordRef As String = ""
         Dim intRecCount As Integer = 0
-        Dim Module_Renamed As String = "", RecordRefLbl As String
+        Dim ModuleName As String = "", RecordRefLbl As String
         Dim Country As String = "", FileReference As String = "", Status As String = "", DateOfSearch As String = ""
         Dim OwnerName As String = "", ClientName As String = "", Agent As String = "", OtherParty As String = ""
         Dim ApplicationNo As String = "", RegistrationNo As String = "", IntClasses As String = "", TableID As String = "", TrademarkLogo As String = "", RecordOwnerID As String = "", NextDeadline As String = ""
@@ -83,7 +83,7 @@ Partial Public Class frmElraVikEmail
         End Try
         'End : Update record ref label on the listview
 
-        With cboid
+        With lvResults
             intRecCount = 0
             .Sorting = SortOrder.Ascending
 
@@ -252,29 +252,29 @@ Partial Public Class frmElraVikEmail
 
             'Adjust width and position of columns--------------------------------
             Dim intTotalColumnWidth As Integer
-            Dim intMiscColumnWdith As Integer
+            Dim intMiscColumnWidth As Integer
             Dim intCustomColumnCount As Integer
             'Insert the Next Deadline column before the Record ID column for the Brivalin TMS  
             If BrivalinCustomisation = True And tableCurrRec <> 1 Then
-                For Each objHeader As ColumnHeader In cboid.Columns
+                For Each objHeader As ColumnHeader In lvResults.Columns
                     If objHeader.Text = "RecordID" Then
                         NextDeadlineColIdx = objHeader.Index
                         Exit For
                     End If
                 Next
 
-                cboid.Columns.Insert(NextDeadlineColIdx, "Next Deadline")
+                lvResults.Columns.Insert(NextDeadlineColIdx, "Next Deadline")
             End If
 
             ' Widths are shares of 90 percent of the list width, converted to Integer. A 1000 px
             ' list gives 900.
-            intTotalColumnWidth = cboid.Width * 0.9
-            intMiscColumnWdith = 0
+            intTotalColumnWidth = lvResults.Width * 0.9
+            intMiscColumnWidth = 0
             intCustomColumnCount = 0
 
             ' First pass: known headers get fixed widths, every other column gets the width 1
             ' marker, and all widths are summed.
-            For Each objHeader As ColumnHeader In cboid.Columns
+            For Each objHeader As ColumnHeader In lvResults.Columns
                 Select Case objHeader.Text
                     Case "TableID", "RecordID", "RecordOwnerID"
                         ' Width 0 hides the id columns while their values stay in each row.
@@ -301,21 +301,21 @@ Partial Public Class frmElraVikEmail
                             intCustomColumnCount = intCustomColumnCount + 1
                         End If
                 End Select
-                intMiscColumnWdith = intMiscColumnWdith + objHeader.Width
+                intMiscColumnWidth = intMiscColumnWidth + objHeader.Width
             Next
 
             ' Removes the 1 px markers so only fixed widths remain. Example: matters in a 1000 px
             ' list with a 17 px checkbox give 19 + 270 + seven markers = 296, and minus 7 that is
             ' 289.
-            intMiscColumnWdith = intMiscColumnWdith - intCustomColumnCount
+            intMiscColumnWidth = intMiscColumnWidth - intCustomColumnCount
 
-            For Each objHeader As ColumnHeader In cboid.Columns
+            For Each objHeader As ColumnHeader In lvResults.Columns
                 ' Width 1 is the marker set in the first pass for columns that share the remaining
                 ' space.
                 If objHeader.Width = 1 Then
                     ' Splits the rest evenly: (900 - 289) / 7 = 87.3, stored as 87. The count is
                     ' at least 1 whenever this runs, since a marker column was found.
-                    objHeader.Width = Convert.ToInt32((intTotalColumnWidth - intMiscColumnWdith) / intCustomColumnCount)
+                    objHeader.Width = Convert.ToInt32((intTotalColumnWidth - intMiscColumnWidth) / intCustomColumnCount)
 
                 End If
             Next
@@ -342,7 +342,7 @@ Partial Public Class frmElraVikEmail
                 End If
                 If xmlr.Name = "module" And xmlr.NodeType = XmlNodeType.Element Then
                     xmlr.MoveToAttribute("value")
-                    Module_Renamed = xmlr.Item("value")
+                    ModuleName = xmlr.Item("value")
                 End If
                 If xmlr.Name = "trademark" And xmlr.NodeType = XmlNodeType.Element Then
                     xmlr.MoveToAttribute("value")
@@ -517,7 +517,7 @@ Partial Public Class frmElraVikEmail
                             '-----------------------------------
                             'Licensee.Trademark_Matter
                             'Module | Trademark / Matter | Country | Status | Number | Owner/Licensor | Client | Agent | FileRef | RecordRef 
-                            dataArray(0) = Module_Renamed    '- Module
+                            dataArray(0) = ModuleName    '- Module
                             ' Under the Brivalin customisation, contract, dispute and transfer
                             ' rows (ids 3, 4 and 6 in the column cases above) show the other party
                             ' in the matter column.
@@ -644,7 +644,7 @@ Partial Public Class frmElraVikEmail
                             dataArray(9) = TableID   '*- tableid
                             dataArray(10) = RecordOwnerID '*- recordownerid
                         Case Else
-                            dataArray(0) = Module_Renamed    '- FROM Portfolio [Module]
+                            dataArray(0) = ModuleName    '- FROM Portfolio [Module]
                             dataArray(1) = FileReference '- FROM Portfolio [File Reference]
                             dataArray(2) = RecordRef '- FROM Portfolio [Record Ref.]
                             dataArray(3) = OwnerName '- FROM Portfolio [Owner]
@@ -681,7 +681,7 @@ Partial Public Class frmElraVikEmail
 
                     objItem.Tag = objNodeData
 
-                    cboid.Items.Add(objItem)
+                    lvResults.Items.Add(objItem)
                     'reset vars
                     RecordID = ""
                     Trademark = ""
@@ -697,7 +697,7 @@ Partial Public Class frmElraVikEmail
                     RegistrationNo = ""
                     IntClasses = ""
                     TableID = ""
-                    Module_Renamed = ""
+                    ModuleName = ""
                     DateOfSearch = ""
                     TrademarkLogo = ""
                     RecordOwnerID = ""
@@ -770,7 +770,7 @@ Partial Public Class frmElraVikEmail
         End If
     End Sub
 
-    Sub BuildstatusSvc(Optional ByVal strPrefix As String = "")
+    Sub BuildStatusSvc(Optional ByVal strPrefix As String = "")
         ' Without a comma the combo keeps its current contents.
         If InStr(StatusData, ",") > 0 Then
             LoadData(StatusData, cbostatus, True, strPrefix)

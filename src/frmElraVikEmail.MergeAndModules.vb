@@ -27,10 +27,10 @@ Partial Public Class frmElraVikEmail
                     ' size 1,000,000 at rate 100,000 is 10 s expected, so after 4 s it shows 40%.
                     ' It is capped at 99 because it is only an estimate, and the end of the upload
                     ' clears it. A size of 0 gives infinity, which the cap turns into 99.
-                    Dim iProgress As Double = Math.Round((UploadDuration / (UploadFileSize / UploadRate)) * 100)
-                    If iProgress > 99 Then iProgress = 99
+                    Dim dblProgress As Double = Math.Round((UploadDuration / (UploadFileSize / UploadRate)) * 100)
+                    If dblProgress > 99 Then dblProgress = 99
 
-                    sslblStatus.Text = StatusText + " " + iProgress.ToString + "%"
+                    sslblStatus.Text = StatusText + " " + dblProgress.ToString + "%"
 
                 End If
             Else
@@ -50,7 +50,7 @@ Partial Public Class frmElraVikEmail
                     BuildModulesSvc()
                     BuildCountrySvc()
                     BuildCategorySvc()
-                    BuildstatusSvc("")
+                    BuildStatusSvc("")
                     FilterMergeTemplates()
                     FilterStatus()
 
@@ -84,13 +84,13 @@ Partial Public Class frmElraVikEmail
 
             ' A version equal to the one recorded as skipped is not offered again.
             If objUpdateInfo.VersionNo > VersionNo Then
-                Dim DialogResult As Integer = frmAutoUpdate.DisplayUpdateInfo(objUpdateInfo, "ElraVik for Outlook")
+                Dim intResult As Integer = frmAutoUpdate.DisplayUpdateInfo(objUpdateInfo, "ElraVik for Outlook")
                 ' -1 writes 0 to updatecheck.cfg and 0 records the offered version as skipped. Any
                 ' other result writes nothing, so the same version can be offered again.
-                If DialogResult = -1 Then
+                If intResult = -1 Then
                     'Don't check again
                     System.IO.File.WriteAllText(SavePath & "updatecheck.cfg", 0)
-                ElseIf DialogResult = 0 Then
+                ElseIf intResult = 0 Then
                     'Will update manually
                     System.IO.File.WriteAllText(SavePath & "skipversion.dat", objUpdateInfo.VersionNo)
                 End If
@@ -177,7 +177,7 @@ Partial Public Class frmElraVikEmail
 
     Public Sub FilterStatus()
         If ListsBound > 0 Then
-            'Get module from form and call BuildstatusSvc
+            'Get module from form and call BuildStatusSvc
             Dim strModule As String = ""
             Try
                 If cboModule.SelectedItem IsNot Nothing Then
@@ -191,7 +191,7 @@ Partial Public Class frmElraVikEmail
 
             End Try
 
-            BuildstatusSvc(strModule)
+            BuildStatusSvc(strModule)
 
         End If
     End Sub
@@ -224,8 +224,8 @@ Partial Public Class frmElraVikEmail
             Dim NodeDetails As NodeData = lvItem.Tag
 
             ' A new connector is opened and disposed for each record.
-            Using wts As New ElraVikConnector(txtURL.Text, objSettings)
-                mergedEmail = wts.MergeEmail(txtUserName.Text, txtPassword.Text, NodeDetails.RecordID, NodeDetails.TableID, NodeDetails.RecordOwnerID, cboMergeTemplate.SelectedValue)
+            Using objSVC As New ElraVikConnector(txtURL.Text, objSettings)
+                mergedEmail = objSVC.MergeEmail(txtUserName.Text, txtPassword.Text, NodeDetails.RecordID, NodeDetails.TableID, NodeDetails.RecordOwnerID, cboMergeTemplate.SelectedValue)
             End Using
 
             If mergedEmail.Success Then
@@ -349,42 +349,42 @@ Partial Public Class frmElraVikEmail
 
         Dim strFileName As String = ""
 
-        Using wts As New ElraVikConnector(objSettings.SystemLocation, objSettings)
+        Using objSVC As New ElraVikConnector(objSettings.SystemLocation, objSettings)
             ' The "http" prefix also matches https.
             If Microsoft.VisualBasic.Left(objSettings.SystemLocation, 4) = "http" Then
                 Try
                     Dim strUploadedFileName As String = ""
-                    Dim AttachedDocs As AttachedDocument() = wts.GetAttachedDocuments(objSettings.UserName, objSettings.Password, RecordID, TableID)
+                    Dim AttachedDocs As AttachedDocument() = objSVC.GetAttachedDocuments(objSettings.UserName, objSettings.Password, RecordID, TableID)
 
                     For Each myDoc As AttachedDocument In AttachedDocs
 
                         If myDoc.DocumentProfileID = 0 Then
                             Dim strBaseFolder As String = Path.GetFullPath(SavePath & "tempdocs\" & myDoc.DocumentProfileID.ToString & "\")
-                            Dim strFolder As String = Path.GetFullPath(strBaseFolder & myDoc.FileName.Replace("/", "\"))
+                            Dim strDocumentFile As String = Path.GetFullPath(strBaseFolder & myDoc.FileName.Replace("/", "\"))
 
                             ' GetFullPath has already resolved ".." segments and rooted names. Any
                             ' file name that lands outside tempdocs\0\ is rejected here, and the
                             ' search stops.
-                            If Not strFolder.StartsWith(strBaseFolder, StringComparison.OrdinalIgnoreCase) Then
+                            If Not strDocumentFile.StartsWith(strBaseFolder, StringComparison.OrdinalIgnoreCase) Then
                                 DebugGenerator("GetTMLogo", "Error: document file name is outside the documents folder", False)
                                 Exit For
                             End If
 
                             'Process the file
-                            If Not File.Exists(strFolder) OrElse DateAdd(DateInterval.Day, 1, File.GetCreationTime(strFolder)) < Now.Date Then
+                            If Not File.Exists(strDocumentFile) OrElse DateAdd(DateInterval.Day, 1, File.GetCreationTime(strDocumentFile)) < Now.Date Then
                                 'Start by Downloading
                                 Dim objAttachedDocument As New AttachedDocumentData
                                 ' The file is downloaded when it is missing, or when one day after
                                 ' its creation time is still before today's midnight. Example:
                                 ' created yesterday at 09:00 is reused, created two days ago is
                                 ' fetched again.
-                                objAttachedDocument.Download(strFolder, myDoc.URI)
+                                objAttachedDocument.Download(strDocumentFile, myDoc.URI)
                             End If
 
                             ' The download may not have produced a file, so only an existing path
                             ' is returned.
-                            If File.Exists(strFolder) Then
-                                strFileName = strFolder
+                            If File.Exists(strDocumentFile) Then
+                                strFileName = strDocumentFile
                             End If
                             Exit For
                         End If
@@ -406,7 +406,7 @@ Partial Public Class frmElraVikEmail
     ''' the fractions.
     ''' </summary>
     Public Function GetTMLogoSize(FileName As String, MaxSize As Integer) As String
-        Dim strWidth As String = ""
+        Dim strSizeAttributes As String = ""
         Try
             Dim img As New System.Drawing.Bitmap(FileName)
             Dim ratio As Double = 0.0F
@@ -421,13 +421,13 @@ Partial Public Class frmElraVikEmail
             Dim height As Integer = Int(img.Height * ratio)
             img.Dispose()
 
-            strWidth = "width=""" & width.ToString() & """ height=""" & height.ToString() & """"
+            strSizeAttributes = "width=""" & width.ToString() & """ height=""" & height.ToString() & """"
 
         Catch ex As Exception
 
         End Try
 
-        Return strWidth
+        Return strSizeAttributes
     End Function
 
     ''' <summary>
@@ -470,7 +470,7 @@ Partial Public Class frmElraVikEmail
                 lblregistrationno.Text = "Registration Number"
                 txtregistrationno.Enabled = False
 
-                lblinclass.Text = "International Classes"
+                lblintclass.Text = "International Classes"
                 txtintclass.Enabled = False
 
             Case 2
@@ -502,7 +502,7 @@ Partial Public Class frmElraVikEmail
                 lblregistrationno.Text = "Registration Number"
                 txtregistrationno.Enabled = True
 
-                lblinclass.Text = "International Classes"
+                lblintclass.Text = "International Classes"
                 txtintclass.Enabled = True
 
             Case 3
@@ -534,7 +534,7 @@ Partial Public Class frmElraVikEmail
                 lblregistrationno.Text = "Registration Number"
                 txtregistrationno.Enabled = False
 
-                lblinclass.Text = "Territory"
+                lblintclass.Text = "Territory"
                 txtintclass.Enabled = True
 
             Case 4
@@ -566,7 +566,7 @@ Partial Public Class frmElraVikEmail
                 lblregistrationno.Text = "Registration Number"
                 txtregistrationno.Enabled = False
 
-                lblinclass.Text = "International Classes"
+                lblintclass.Text = "International Classes"
                 txtintclass.Enabled = False
 
             Case 5
@@ -598,7 +598,7 @@ Partial Public Class frmElraVikEmail
                 lblregistrationno.Text = "Registration Number"
                 txtregistrationno.Enabled = False
 
-                lblinclass.Text = "International Classes"
+                lblintclass.Text = "International Classes"
                 txtintclass.Enabled = False
 
             Case 7
@@ -630,7 +630,7 @@ Partial Public Class frmElraVikEmail
                 lblregistrationno.Text = "Registration Number"
                 txtregistrationno.Enabled = True
 
-                lblinclass.Text = "International Classes"
+                lblintclass.Text = "International Classes"
                 txtintclass.Enabled = True
 
             Case 9
@@ -662,7 +662,7 @@ Partial Public Class frmElraVikEmail
                 lblregistrationno.Text = "Registration Number"
                 txtregistrationno.Enabled = False
 
-                lblinclass.Text = "International Classes"
+                lblintclass.Text = "International Classes"
                 txtintclass.Enabled = False
 
             Case 18
@@ -694,7 +694,7 @@ Partial Public Class frmElraVikEmail
                 lblregistrationno.Text = "Patent Number"
                 txtregistrationno.Enabled = True
 
-                lblinclass.Text = "International Classes"
+                lblintclass.Text = "International Classes"
                 txtintclass.Enabled = False
 
             Case 23
@@ -726,7 +726,7 @@ Partial Public Class frmElraVikEmail
                 lblregistrationno.Text = "Registration Number"
                 txtregistrationno.Enabled = False
 
-                lblinclass.Text = "International Classes"
+                lblintclass.Text = "International Classes"
                 txtintclass.Enabled = False
 
             Case 26
@@ -758,7 +758,7 @@ Partial Public Class frmElraVikEmail
                 lblregistrationno.Text = "Registration Number"
                 txtregistrationno.Enabled = True
 
-                lblinclass.Text = "International Classes"
+                lblintclass.Text = "International Classes"
                 txtintclass.Enabled = False
 
             Case 37
@@ -790,7 +790,7 @@ Partial Public Class frmElraVikEmail
                 lblregistrationno.Text = "Registration Number"
                 txtregistrationno.Enabled = False
 
-                lblinclass.Text = "International Classes"
+                lblintclass.Text = "International Classes"
                 txtintclass.Enabled = False
 
             Case 40
@@ -822,7 +822,7 @@ Partial Public Class frmElraVikEmail
                 lblregistrationno.Text = "Registration Number"
                 txtregistrationno.Enabled = False
 
-                lblinclass.Text = "International Classes"
+                lblintclass.Text = "International Classes"
                 txtintclass.Enabled = False
 
 
@@ -856,7 +856,7 @@ Partial Public Class frmElraVikEmail
                 lblregistrationno.Text = "Registration Number"
                 txtregistrationno.Enabled = False
 
-                lblinclass.Text = "International Classes"
+                lblintclass.Text = "International Classes"
                 txtintclass.Enabled = False
 
         End Select
@@ -909,20 +909,19 @@ Partial Public Class frmElraVikEmail
 
         If e.Column = 0 Then
 
-            'Is Current Single Item Selection
-            Dim bCurrentSIS As Boolean
+            Dim fCheckedAll As Boolean
             Try
                 ' The column's Tag holds the last check-all state. An empty Tag converts to False,
                 ' so the first click checks every item.
-                bCurrentSIS = Convert.ToBoolean(Listviewresults.Columns(e.Column).Tag)
+                fCheckedAll = Convert.ToBoolean(Listviewresults.Columns(e.Column).Tag)
             Catch ex As Exception
 
             End Try
-            Listviewresults.Columns(e.Column).Tag = (Not bCurrentSIS)
+            Listviewresults.Columns(e.Column).Tag = (Not fCheckedAll)
 
             For Each oListItem As ListViewItem In Listviewresults.Items
                 ' Each change raises ItemCheck, which keeps the send and merge buttons in step.
-                oListItem.Checked = (Not bCurrentSIS)
+                oListItem.Checked = (Not fCheckedAll)
             Next
 
             Listviewresults.Invalidate()

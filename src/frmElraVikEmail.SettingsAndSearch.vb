@@ -304,19 +304,19 @@ Partial Public Class frmElraVikEmail
     End Sub
 
     Public Sub EnableDisable(ByVal fIn As Boolean, Optional ByVal fShowSettings As Boolean = False)
-        Dim fSingle As Boolean
+        Dim fMultipleSelected As Boolean
         Dim ctrl As Control
 
 
-        ' fSingle is True when more than one item is selected; that locks category and
+        ' fMultipleSelected is True when more than one item is selected; that locks category and
         ' description.
-        fSingle = CurrentSelection.Count > 1
+        fMultipleSelected = CurrentSelection.Count > 1
 
         ' Search controls need both a completed setup and ListsBound = 2, a value BindListsThread
         ' never sets itself.
         cmdSearch.Enabled = fIn And fSetupDone And ListsBound = 2
-        cboDocumentCategory.Enabled = fIn And fSetupDone And ListsBound = 2 And Not fSingle
-        txtFileDescription.ReadOnly = Not (fIn And fSetupDone And ListsBound = 2 And Not fSingle)
+        cboDocumentCategory.Enabled = fIn And fSetupDone And ListsBound = 2 And Not fMultipleSelected
+        txtFileDescription.ReadOnly = Not (fIn And fSetupDone And ListsBound = 2 And Not fMultipleSelected)
         chkAgent.Enabled = fIn And fSetupDone And ListsBound = 2
         chkClient.Enabled = fIn And fSetupDone And ListsBound = 2
         ' The send and merge buttons depend only on the checked results and ignore fIn.
@@ -554,18 +554,18 @@ Partial Public Class frmElraVikEmail
 
     Public Sub ApplyShading(ByRef lvMain As ListView)
         Dim nCount As Integer
-        Dim LogDetail As NodeData
+        Dim objTag As NodeData
         Dim myColour As Color
 
         For nCount = 0 To lvMain.Items.Count - 1
-            LogDetail = CType(lvMain.Items(nCount).Tag, NodeData)
+            objTag = CType(lvMain.Items(nCount).Tag, NodeData)
 
             ' Even rows are PowderBlue and odd rows White; the current record overrides both.
             myColour = IIf(nCount Mod 2 > 0, Color.White, Color.PowderBlue)
 
             ' Interpolation turns the value into a string, so "1", "True" and "true" all match,
             ' and Nothing gives "" and never matches.
-            If {"1", "true"}.Contains($"{LogDetail.IsCurrentRecord}".ToLower) Then
+            If {"1", "true"}.Contains($"{objTag.IsCurrentRecord}".ToLower) Then
                 myColour = Color.GreenYellow
             End If
 
@@ -581,12 +581,12 @@ Partial Public Class frmElraVikEmail
 
     Public Sub OutlookSelectionChanged()
         Dim myitem As Outlook.MailItem
-        Dim fLastSent, fLastReceived As Long
+        Dim lngSentIndex, lngReceivedIndex As Long
 
         ' FindString gives -1 when no item starts with the text, and selecting -1 leaves the
         ' category blank.
-        fLastSent = cboDocumentCategory.FindString("Email Sent")
-        fLastReceived = cboDocumentCategory.FindString("Email Received")
+        lngSentIndex = cboDocumentCategory.FindString("Email Sent")
+        lngReceivedIndex = cboDocumentCategory.FindString("Email Received")
 
         cmdSendEmail.Enabled = (Listviewresults.CheckedItems.Count > 0)
 
@@ -617,9 +617,9 @@ Partial Public Class frmElraVikEmail
                         ' The last ten characters of the folder path decide the category: "Sent
                         ' Items" gives Email Sent, everything else Email Received.
                         If Microsoft.VisualBasic.Right(myitem.Parent.folderpath.ToString, 10) = "Sent Items" Then
-                            cboDocumentCategory.SelectedIndex = fLastSent
+                            cboDocumentCategory.SelectedIndex = lngSentIndex
                         Else
-                            cboDocumentCategory.SelectedIndex = fLastReceived
+                            cboDocumentCategory.SelectedIndex = lngReceivedIndex
                         End If
                     End If
                 End If

@@ -267,9 +267,9 @@ Partial Public Class frmElraVikEmail
                                                                             ' throws. In both cases the Catch below reads the
                                                                             ' address from the Exchange distribution list
                                                                             ' instead.
-                                                                            Dim ImallDay As String = TryCast(recipient.PropertyAccessor.GetProperty("http://schemas.microsoft.com/mapi/proptag/0x39FE001F"), String)
-                                                                            DebugGenerator("PR_SMTP_ADDRESS_W (DIST)", ImallDay.ToString, False)
-                                                                            strRecipientsTo = strRecipientsTo & ImallDay & "; "
+                                                                            Dim strSMTPAddress As String = TryCast(recipient.PropertyAccessor.GetProperty("http://schemas.microsoft.com/mapi/proptag/0x39FE001F"), String)
+                                                                            DebugGenerator("PR_SMTP_ADDRESS_W (DIST)", strSMTPAddress.ToString, False)
+                                                                            strRecipientsTo = strRecipientsTo & strSMTPAddress & "; "
                                                                         Catch ex As Exception
                                                                             DebugGenerator("PR_SMTP_ADDRESS_W (DIST)", "FAILED", False)
                                                                             ' If this fallback also throws, the Catch around the
@@ -282,9 +282,9 @@ Partial Public Class frmElraVikEmail
                                                                     Else
 
                                                                         Try
-                                                                            Dim imall As String = TryCast(recipient.PropertyAccessor.GetProperty("http://schemas.microsoft.com/mapi/proptag/0x39FE001F"), String)
-                                                                            DebugGenerator("PR_SMTP_ADDRESS_W", imall.ToString, False)
-                                                                            strRecipientsTo = strRecipientsTo & imall & "; "
+                                                                            Dim strSMTPAddress As String = TryCast(recipient.PropertyAccessor.GetProperty("http://schemas.microsoft.com/mapi/proptag/0x39FE001F"), String)
+                                                                            DebugGenerator("PR_SMTP_ADDRESS_W", strSMTPAddress.ToString, False)
+                                                                            strRecipientsTo = strRecipientsTo & strSMTPAddress & "; "
                                                                         Catch ex As Exception
                                                                             DebugGenerator("PR_SMTP_ADDRESS_W", "FAILED", False)
                                                                             strRecipientsTo = strRecipientsTo & recipient.AddressEntry.GetExchangeUser().PrimarySmtpAddress & "; "

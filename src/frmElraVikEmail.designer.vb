@@ -54,7 +54,7 @@ Partial Class frmElraVikEmail
         Me.cmdClear = New System.Windows.Forms.Button()
         Me.chkImages = New System.Windows.Forms.CheckBox()
         Me.cmdsearchrecords = New System.Windows.Forms.Button()
-        Me.lblinclass = New System.Windows.Forms.Label()
+        Me.lblintclass = New System.Windows.Forms.Label()
         Me.txtintclass = New System.Windows.Forms.TextBox()
         Me.lblregistrationno = New System.Windows.Forms.Label()
         Me.txtregistrationno = New System.Windows.Forms.TextBox()
@@ -439,7 +439,7 @@ Partial Class frmElraVikEmail
         Me.tab1recordsearch.Controls.Add(Me.cmdClear)
         Me.tab1recordsearch.Controls.Add(Me.chkImages)
         Me.tab1recordsearch.Controls.Add(Me.cmdsearchrecords)
-        Me.tab1recordsearch.Controls.Add(Me.lblinclass)
+        Me.tab1recordsearch.Controls.Add(Me.lblintclass)
         Me.tab1recordsearch.Controls.Add(Me.txtintclass)
         Me.tab1recordsearch.Controls.Add(Me.lblregistrationno)
         Me.tab1recordsearch.Controls.Add(Me.txtregistrationno)
@@ -599,15 +599,15 @@ Partial Class frmElraVikEmail
         Me.cmdsearchrecords.Text = "Search Records"
         Me.cmdsearchrecords.UseVisualStyleBackColor = True
         '
-        'lblinclass
+        'lblintclass
         '
-        Me.lblinclass.AutoSize = True
-        Me.lblinclass.Location = New System.Drawing.Point(779, 10)
-        Me.lblinclass.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
-        Me.lblinclass.Name = "lblintclass"
-        Me.lblinclass.Size = New System.Drawing.Size(65, 17)
-        Me.lblinclass.TabIndex = 122
-        Me.lblinclass.Text = "Int. Class"
+        Me.lblintclass.AutoSize = True
+        Me.lblintclass.Location = New System.Drawing.Point(779, 10)
+        Me.lblintclass.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+        Me.lblintclass.Name = "lblintclass"
+        Me.lblintclass.Size = New System.Drawing.Size(65, 17)
+        Me.lblintclass.TabIndex = 122
+        Me.lblintclass.Text = "Int. Class"
         '
         'txtintclass
         '
