@@ -30,8 +30,6 @@ Public Class AttachedDocumentData
 
             strPostdata = "UserName=" & System.Net.WebUtility.UrlEncode(objSettings.UserName) & "&Password=" & System.Net.WebUtility.UrlEncode(objSettings.Password)
 
-            Dim json = ""
-
             Dim request As System.Net.HttpWebRequest = CType(System.Net.WebRequest.Create(strSystemLocation & URI), System.Net.HttpWebRequest)
             request.Method = "POST"
             request.ContentType = "application/x-www-form-urlencoded"
@@ -40,12 +38,12 @@ Public Class AttachedDocumentData
             ' 0 means no proxy, 1 and 2 use the system proxy, and 3 uses the configured server.
             ' With any other value, or 3 with a blank server, the request keeps its default proxy.
             Select Case objSettings.ProxyAuthType
-                Case 0
+                Case ProxyAuthTypes.NoProxy
                     request.Proxy = System.Net.GlobalProxySelection.GetEmptyWebProxy()
                 Case 1, 2
                     request.Proxy = System.Net.WebRequest.GetSystemWebProxy()
                     request.Proxy.Credentials = System.Net.CredentialCache.DefaultCredentials
-                Case 3
+                Case ProxyAuthTypes.ManualProxy
                     If objSettings.ProxyServer <> "" Then request.Proxy = New System.Net.WebProxy(objSettings.ProxyServer, objSettings.ProxyBypassOnLocal)
                     ' Either a proxy user name or a proxy password alone is enough to send
                     ' explicit credentials.
@@ -98,12 +96,12 @@ Public Class AutoUpdate
             request.Credentials = System.Net.CredentialCache.DefaultCredentials
             ' This uses the same proxy selection as AttachedDocumentData.Download.
             Select Case ElraVikSettings.ProxyAuthType
-                Case 0
+                Case ProxyAuthTypes.NoProxy
                     request.Proxy = System.Net.GlobalProxySelection.GetEmptyWebProxy()
                 Case 1, 2
                     request.Proxy = System.Net.WebRequest.GetSystemWebProxy()
                     request.Proxy.Credentials = System.Net.CredentialCache.DefaultCredentials
-                Case 3
+                Case ProxyAuthTypes.ManualProxy
                     If ElraVikSettings.ProxyServer <> "" Then request.Proxy = New System.Net.WebProxy(ElraVikSettings.ProxyServer, ElraVikSettings.ProxyBypassOnLocal)
                     If ElraVikSettings.ProxyUsername <> "" Or ElraVikSettings.ProxyPassword <> "" Then
                         request.Proxy.Credentials = New System.Net.NetworkCredential(ElraVikSettings.ProxyUsername, ElraVikSettings.ProxyPassword)

@@ -9,9 +9,6 @@ Partial Public Class frmElraVikEmail
     Private Sub tmrUpdateStatus_Tick(sender As Object, e As EventArgs) Handles tmrUpdateStatus.Tick
 
         If fSetupDone Then
-            If BrivalinCustomisation Then
-            End If
-
             If IsUploading Then
                 If UploadFileSize > -1 Then
                     ' On the first tick of an upload the current status text is kept as the base.
@@ -215,12 +212,10 @@ Partial Public Class frmElraVikEmail
 
         StatusUpdate("Generating merged emails...")
 
-        strErrorTotal = ""
-
         For Each lvItem As ListViewItem In Listviewresults.CheckedItems
 
             'Do the merge...
-            Dim mergedEmail As New MergedEmail
+            Dim mergedEmail As MergedEmail
             Dim NodeDetails As NodeData = lvItem.Tag
 
             ' A new connector is opened and disposed for each record.

@@ -180,10 +180,8 @@ Partial Public Class frmElraVikEmail
                     MsgBox("Debug mode is off", vbInformation, AppTitle)
                 End If
             ElseIf txtURL.Text.ToLower.Trim.EndsWith(":debugfile") Then
-                Dim result As Boolean
                 Dim DebugFileName As String = SavePath & "debug.txt"
-                result = System.IO.File.Exists(DebugFileName)
-                If result Then
+                If System.IO.File.Exists(DebugFileName) Then
                     Process.Start(DebugFileName)
                 Else
                     MsgBox("Debug file does not exist!", vbCritical, AppTitle)
@@ -527,7 +525,7 @@ Partial Public Class frmElraVikEmail
         ' when a logo name is set.
         If e.Item.SubItems(2) Is e.SubItem AndAlso _
             myTag.TMLogo <> "" AndAlso _
-            {2, 5, 18, 40}.Contains(CInt(myTag.TableID)) Then
+            {2, 5, 18, 40}.Contains(myTag.TableID) Then
 
             ' With no local logo file the cell falls back to plain text.
             If Not System.IO.File.Exists(ImagePath & myTag.TMLogo) Then

@@ -63,7 +63,6 @@ Partial Public Class frmElraVikEmail
     ''' through Invoke-aware helpers and MessageBox, so it can run off the UI thread.
     ''' </summary>
     Private Sub UploadEmailThread(ClientPublish As Boolean, AgentPublish As Boolean, FileDescription As String, DocumentCategoryID As Integer, Categorize As String, SentCategoryID As Integer, ReceivedCategoryID As Integer, Selection As List(Of Object), URL As String, objSettings As Settings, UserName As String, Password As String)
-        Dim strURL As String = URL
         Dim strBase64 As String = ""
         Dim objSel As Object
         Dim strEmailFrom As String = ""
@@ -72,13 +71,10 @@ Partial Public Class frmElraVikEmail
         Dim dtmEmailDate As Date
         Dim lngEmailPriority As Long
         Dim fEmailHasAttachments As Boolean
-        Dim fClientPublish As Boolean = ClientPublish
-        Dim fAgentPublish As Boolean = AgentPublish
         Dim strFileName As String = ""
         Dim strFileDescription As String = ""
         Dim listviewmessage As ListViewItem
         Dim itmtag As NodeData
-        itmtag = Nothing
         Dim failupload As New System.Text.StringBuilder
         ' The checked records are copied once, before any upload. Ticking or unticking rows while
         ' the upload runs does not change this run.
@@ -98,14 +94,14 @@ Partial Public Class frmElraVikEmail
             ' Either a typed description or multiple mode, which uses each subject, is required
             ' before anything is sent.
             If FileDescription <> "" Or fMultipleItems = True Then
-                DebugGenerator("FileDescription: ", FileDescription.ToString, False)
+                DebugGenerator("FileDescription: ", FileDescription, False)
 
                 ' The prefix check also accepts "https". Any other URL ends the method with no
                 ' message.
-                If Microsoft.VisualBasic.Left(strURL, 4) = "http" Then
+                If Microsoft.VisualBasic.Left(URL, 4) = "http" Then
 
                     DebugGenerator("Microsoft.VisualBasic.Left(strUrl, 4): ", "True", False)
-                    DebugGenerator("objSVC.SvcUrl: ", strURL.ToString(), False)
+                    DebugGenerator("objSVC.SvcUrl: ", URL, False)
 
                     Try
 
@@ -333,8 +329,6 @@ Partial Public Class frmElraVikEmail
 
                                                             DebugGenerator(ex.ToString, "mailItem.Recipients INNER", True)
 
-                                                        Finally
-
                                                         End Try
 
                                                     End If
@@ -428,7 +422,7 @@ Partial Public Class frmElraVikEmail
 
                                                 strFileName = CleanFileName(strFileDescription & ".msg", True, 50)
 
-                                                DebugGenerator("strFileName", strFileName.ToString, False)
+                                                DebugGenerator("strFileName", strFileName, False)
 
                                             Else
                                                 ' SplitDescription fills strFileDescription and
@@ -437,7 +431,7 @@ Partial Public Class frmElraVikEmail
                                                 SplitDescription(FileDescription, strFileDescription, strFileName)
                                                 DebugGenerator("strFileDescription", strFileDescription, False)
                                                 strFileName = CleanFileName(strFileName, True, 50)
-                                                DebugGenerator("strFileName: ", strFileName.ToString, False)
+                                                DebugGenerator("strFileName: ", strFileName, False)
 
                                             End If
 
@@ -492,7 +486,7 @@ Partial Public Class frmElraVikEmail
                                                         UserName,
                                                         Password,
                                                         itmtag.RecordID,
-                                                        CInt(itmtag.TableID),
+                                                        itmtag.TableID,
                                                         strEmailFrom,
                                                         strEmailTo,
                                                         strEmailCC,
@@ -500,8 +494,8 @@ Partial Public Class frmElraVikEmail
                                                         CInt(lngEmailPriority),
                                                         fEmailHasAttachments,
                                                         DocumentCategoryID,
-                                                        fClientPublish,
-                                                        fAgentPublish,
+                                                        ClientPublish,
+                                                        AgentPublish,
                                                         strFileName,
                                                         strFileDescription,
                                                         strBase64)
@@ -580,7 +574,6 @@ Partial Public Class frmElraVikEmail
 
                                             End If
 
-                                        Else
                                         End If
 
                                     Else
@@ -614,7 +607,7 @@ Partial Public Class frmElraVikEmail
                         UploadFileSize = 0
                         IsUploading = False
 
-                        DebugGenerator("Error covering whole procedure", ex.Message.ToString, True)
+                        DebugGenerator("Error covering whole procedure", ex.Message, True)
                         failupload.AppendLine("Sending stopped: " & ex.Message)
                         MessageBox.Show("There were errors sending some or all e-mails to ElraVik. Please see below:" & ControlChars.NewLine & ControlChars.NewLine & failupload.ToString(), "Send to ElraVik Complete", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 

@@ -76,8 +76,7 @@ Public Class frmPicker
             ' midnight. A file created yesterday at 15:00 gives today 15:00 and is reused, while
             ' one created two days ago at 23:00 gives yesterday 23:00 and is downloaded again.
             Try
-                If IO.File.Exists(DocumentPath) AndAlso DateAdd(DateInterval.Day, 1, IO.File.GetCreationTime(DocumentPath)) >= Now.Date Then
-                Else
+                If Not IO.File.Exists(DocumentPath) OrElse DateAdd(DateInterval.Day, 1, IO.File.GetCreationTime(DocumentPath)) < Now.Date Then
                     objAttachedDocumentData.Download(DocumentPath, objAttachedDocument.URI)
                 End If
                 If IO.File.Exists(DocumentPath) Then CurrentMessage.Attachments.Add(DocumentPath, , , )

@@ -1,5 +1,5 @@
 ' Stand-in for the ElraVik server, which cannot be had here. It serves what the add-in calls, as
-' the contract in the project's PLAN.md sets out: the SOAP 1.1 service ElraVikEmailSvc at
+' the add-in reads it: the SOAP 1.1 service ElraVikEmailSvc at
 ' /WebSvc/ElraVikEmailSvc.asmx (document/literal wrapped, namespace http://tempuri.org/), document
 ' downloads (POST /Documents/<id>/<FileName> with the form fields UserName and Password) and the
 ' update page (GET /update). Every answer is computed from the request and the data file
